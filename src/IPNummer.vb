@@ -1,0 +1,48 @@
+Imports System.Xml.Serialization
+Public Class IPnummer
+    Private IP0_ As Byte
+    Private IP1_ As Byte
+    Private IP2_ As Byte
+    Private IP3_ As Byte
+    <XmlIgnore>
+    Public Property Wert As String
+        Set(value As String)
+            ' Bad input is swallowed. Octets converted before the failure keep their new values
+            ' and the rest keep their old ones. Parts after the fourth are ignored.
+            Try
+                Dim bytes() As String = value.Split(".")
+
+                IP0_ = bytes(0)
+                IP1_ = bytes(1)
+                IP2_ = bytes(2)
+                IP3_ = bytes(3)
+
+            Catch ex As Exception
+
+            End Try
+
+        End Set
+        Get
+            Return IP0_.ToString & "." & IP1_.ToString & "." & IP2_.ToString & "." & IP3_.ToString
+        End Get
+    End Property
+
+
+    Public ReadOnly Property UShorts As UInt16()
+        Get
+            Dim cbs(3) As Byte
+
+
+            cbs(0) = IP0_
+            cbs(1) = IP1_
+            cbs(2) = IP2_
+            cbs(3) = IP3_
+            Dim wert0 As UInt16 = BitConverter.ToUInt16(cbs, 0)
+            Dim wert1 As UInt16 = BitConverter.ToUInt16(cbs, 2)
+            Return {wert0, wert1}
+
+        End Get
+
+    End Property
+
+End Class

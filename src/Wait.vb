@@ -1,0 +1,27 @@
+Public Class Wait
+    Dim zeit1 As Date
+    Dim wert1
+
+    ''' <summary>
+    ''' Each change in progress pushes the close deadline 10 seconds ahead.
+    ''' </summary>
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        If ProgressBar1.Value <> wert1 Then
+            zeit1 = Date.Now.AddSeconds(10)
+            wert1 = ProgressBar1.Value
+        End If
+        ' When progress has stalled, the user may close the window; it closes itself only if
+        ' progress is above zero.
+        If zeit1 < Date.Now Then
+            ControlBox = True
+            If ProgressBar1.Value > 0 Then
+                Dispose()
+            End If
+        End If
+    End Sub
+
+
+    Private Sub Wait_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        wert1 = ProgressBar1.Value
+    End Sub
+End Class
