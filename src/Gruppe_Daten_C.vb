@@ -21,3 +21,6 @@ Public Class Gruppe_Daten_C
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 End Class
+
+Public Class BallastinGruppe
+End Class

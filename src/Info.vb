@@ -17,7 +17,7 @@ Public Class Info
         ' The OEM value must match exactly. If it matches none of the three branches, the
         ' designer's default texts, icon and logo stay.
         If MainForm.OEM = "Zallero und Ellelia" Then
-            Me.Icon = My.Resources.VS_logo_4c_Favicon
+            Me.Icon = My.Resources.DrasaLin_4c_Favicon
             Label3.Text = "SW-Tool Light Controller XSW SMART"
             ' This takes 4 points off the designer size (24 becomes 20) and drops bold, so the
             ' longer partner names fit the label.
@@ -29,7 +29,7 @@ Public Class Info
             Label7.Text = "www.oem-a.example"
             Label8.Text = ""
             Label9.Text = ""
-            Button2.BackgroundImage = My.Resources.VSNAME_4c
+            Button2.BackgroundImage = My.Resources.CALMENO_4c
 
         End If
         If MainForm.OEM = "Selnovio" Then

@@ -181,7 +181,10 @@ Public Class ProjExpl
                 tti.Nodes.Add(ita.Key + "-T" + CStr(16).ToString.PadLeft(2, "0"), "Timer 16 (Autostart)")
             End If
 
-            deviceNode.Nodes.Add(ita.Key + "-BB", "Ballasts")
+            Dim ballastNode = deviceNode.Nodes.Add(ita.Key + "-BB", "Ballasts")
+            For Each itb As Ballast_Daten_C In ita.Ballasts
+                ballastNode.Nodes.Add(itb.Key, itb.Name)
+            Next
 
         Next
         TreeView1.EndUpdate()

@@ -22,3 +22,11 @@ Public Class Szene_Daten_C
 
     Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 End Class
+
+''' <summary>
+''' Scene levels 0..15 of one ballast; entries 18 and 19 hold its lower and upper level.
+''' </summary>
+Public Class BallastSzene
+    Public Key As String = ""
+    Public Dimlevel(19) As Byte
+End Class

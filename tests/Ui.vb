@@ -1,0 +1,69 @@
+Imports System.Collections.Concurrent
+Imports System.Threading
+
+''' <summary>
+''' Runs every test step on one thread that owns all windows, as the program's own message loop
+''' would, with the program's main window (the default instance) shown once.
+''' </summary>
+Public Module Ui
+    Private ReadOnly Arbeit As New BlockingCollection(Of Action)
+    Private Faden As Thread
+    Public App As MainApp
+
+    Public Sub Run(ByVal Aufgabe As Action)
+        SyncLock Arbeit
+            If IsNothing(Faden) Then
+                Faden = New Thread(Sub()
+                                       For Each Schritt In Arbeit.GetConsumingEnumerable()
+                                           Schritt()
+                                       Next
+                                   End Sub)
+                Faden.IsBackground = True
+                Faden.SetApartmentState(ApartmentState.STA)
+                Faden.Start()
+                Arbeit.Add(Sub()
+                               My.Settings.Language = "Deutsch"
+                               App = Global.EVVIVO.My.MyProject.Forms.MainApp
+                               App.Show()
+                               App.Wait(500)
+                           End Sub)
+            End If
+        End SyncLock
+        Dim Fehler As Exception = Nothing
+        Dim Fertig As New ManualResetEventSlim
+        Arbeit.Add(Sub()
+                       Try
+                           Aufgabe()
+                       Catch ex As Exception
+                           Fehler = ex
+                       Finally
+                           Fertig.Set()
+                       End Try
+                   End Sub)
+        Fertig.Wait()
+        If Not IsNothing(Fehler) Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Fehler).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Lets the message loop run until the condition holds or the time is up.
+    ''' </summary>
+    Public Function Until(ByVal Bedingung As Func(Of Boolean), Optional ByVal ms As Integer = 5000) As Boolean
+        Dim Ende = Date.Now.AddMilliseconds(ms)
+        Do Until Bedingung() OrElse Date.Now > Ende
+            App.Wait(20)
+        Loop
+        Return Bedingung()
+    End Function
+
+    ''' <summary>
+    ''' Starts over with an empty project and no document windows.
+    ''' </summary>
+    Public Sub NeuesProjekt()
+        App.NeuMenu.PerformClick()
+        App.Wait(50)
+    End Sub
+
+    Public Function Fenster(Of T As WeifenLuo.WinFormsUI.Docking.DockContent)() As List(Of T)
+        Return App.DockPanel1.Contents.OfType(Of T).ToList
+    End Function
+End Module
