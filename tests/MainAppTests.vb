@@ -72,7 +72,7 @@ Public Class MainAppTests
     Public Sub Language_ChoosesTheCaptions()
         Ui.Run(Sub()
                    Try
-                       My.Settings.Language = "English"
+                       Global.EVVIVO.My.MySettings.Default.Language = "English"
                        Using Englisch As New MainApp
                            Assert.Equal("Available", Englisch.Verfügbar)
                            Assert.Equal("Brightness sensor_typ1", Englisch.Helligkeitssensor_Typ1)
@@ -80,7 +80,7 @@ Public Class MainAppTests
                            Assert.Equal("Project", Englisch.MainProjekt.Name)
                        End Using
                    Finally
-                       My.Settings.Language = "Deutsch"
+                       Global.EVVIVO.My.MySettings.Default.Language = "Deutsch"
                    End Try
                    Assert.Equal("Verfügbar", App.Verfügbar)
                    Assert.Equal(" Ereigniss", App.Ereigniss2)

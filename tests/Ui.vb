@@ -22,7 +22,7 @@ Public Module Ui
                 Faden.SetApartmentState(ApartmentState.STA)
                 Faden.Start()
                 Arbeit.Add(Sub()
-                               My.Settings.Language = "Deutsch"
+                               Global.EVVIVO.My.MySettings.Default.Language = "Deutsch"
                                App = Global.EVVIVO.My.MyProject.Forms.MainApp
                                App.Show()
                                App.Wait(500)
