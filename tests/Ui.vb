@@ -63,6 +63,20 @@ Public Module Ui
         App.Wait(50)
     End Sub
 
+    Private Gateway_ As Gegenstelle
+
+    ''' <summary>
+    ''' The gateway end of the program's serial line, opened once; the program's port is set to it.
+    ''' </summary>
+    Public Function Gateway() As Gegenstelle
+        If IsNothing(Gateway_) Then
+            Gateway_ = New Gegenstelle("/dev/ttyUSB97", 57600)
+            App.MainProjekt.Port = "/dev/ttyUSB97"
+            App.AutomaticPort()
+        End If
+        Return Gateway_
+    End Function
+
     Public Function Fenster(Of T As WeifenLuo.WinFormsUI.Docking.DockContent)() As List(Of T)
         Return App.DockPanel1.Contents.OfType(Of T).ToList
     End Function
