@@ -498,13 +498,18 @@ Public Class MainApp
 
     Private Sub SensorMenu_Click(sender As Object, e As EventArgs) Handles SensorMenu.Click
         If Aktivieren("Sensor") Then Return
-        Dim Fenster As New Sensor(Me)
+        ' The window opens the port while loading, where a failure would break the docking; an
+        ' unusable port is logged instead.
         Try
-            Fenster.Show(DockPanel1, DockState.Document)
+            Using Probe As New IO.Ports.SerialPort(Sensorport)
+                Probe.Open()
+            End Using
         Catch ex As Exception
             FehlerLogger.Fehler = "Sensor: " & ex.Message
-            Fenster.Close()
+            Return
         End Try
+        Dim Fenster As New Sensor(Me)
+        Fenster.Show(DockPanel1, DockState.Document)
     End Sub
 
     Private Sub InfoMenu_Click(sender As Object, e As EventArgs) Handles InfoMenu.Click
