@@ -1,6 +1,6 @@
 ' Stand-in for the DockPanelSuite theme packages (ThemeVS2005/2012/2015 ...), which cannot be had here.
 ' DockPanel refuses to work without a real theme, so this small, plain theme reuses the library's own
-' default parts and adds simple tab strips, pane captions, an auto-hide strip and a draggable splitter.
+' default parts and adds simple tab strips, pane captions, an empty auto-hide strip and a draggable splitter.
 Option Strict On
 Imports System
 Imports System.Collections.Generic
@@ -23,18 +23,18 @@ Public Class StandInTheme
             Extender.DockOutlineFactory = d.DockOutlineFactory
             Extender.PaneIndicatorFactory = d.PaneIndicatorFactory
             Extender.PanelIndicatorFactory = d.PanelIndicatorFactory
+            Extender.AutoHideWindowFactory = d.AutoHideWindowFactory
         End Using
         Dim f As New Factory()
         Extender.DockPaneStripFactory = f
         Extender.DockPaneCaptionFactory = f
         Extender.AutoHideStripFactory = f
-        Extender.AutoHideWindowFactory = f
         Extender.WindowSplitterControlFactory = f
     End Sub
 
     Private Class Factory
         Implements DockPanelExtender.IDockPaneStripFactory, DockPanelExtender.IDockPaneCaptionFactory,
-                   DockPanelExtender.IAutoHideStripFactory, DockPanelExtender.IAutoHideWindowFactory, DockPanelExtender.IWindowSplitterControlFactory
+                   DockPanelExtender.IAutoHideStripFactory, DockPanelExtender.IWindowSplitterControlFactory
         Public Function CreateDockPaneStrip(pane As DockPane) As DockPaneStripBase Implements DockPanelExtender.IDockPaneStripFactory.CreateDockPaneStrip
             Return New TabStrip(pane)
         End Function
@@ -44,30 +44,19 @@ Public Class StandInTheme
         Public Function CreateAutoHideStrip(panel As DockPanel) As AutoHideStripBase Implements DockPanelExtender.IAutoHideStripFactory.CreateAutoHideStrip
             Return New AutoHideStrip(panel)
         End Function
-        Public Function CreateAutoHideWindow(panel As DockPanel) As DockPanel.AutoHideWindowControl Implements DockPanelExtender.IAutoHideWindowFactory.CreateAutoHideWindow
-            Return New AutoHideWindow(panel)
-        End Function
         Public Function CreateSplitterControl(host As ISplitterHost) As SplitterBase Implements DockPanelExtender.IWindowSplitterControlFactory.CreateSplitterControl
             Return New Splitter(host)
         End Function
     End Class
 
     ' Draws one tab: the selected one highlighted, the others plain.
-    Private Shared Sub DrawTab(g As Graphics, r As Rectangle, text As String, selected As Boolean, font As Font, vertical As Boolean)
+    Private Shared Sub DrawTab(g As Graphics, r As Rectangle, text As String, selected As Boolean, font As Font)
         Using b As New SolidBrush(If(selected, SystemColors.Highlight, SystemColors.ControlLight)),
               t As New SolidBrush(If(selected, SystemColors.HighlightText, SystemColors.ControlText)),
               sf As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisCharacter}
             g.FillRectangle(b, r)
             g.DrawRectangle(SystemPens.ControlDark, r.X, r.Y, r.Width - 1, r.Height - 1)
-            If vertical Then ' text turned by 90 degrees, reading downwards
-                Dim saved As GraphicsState = g.Save()
-                g.TranslateTransform(r.Right, r.Top)
-                g.RotateTransform(90)
-                g.DrawString(text, font, t, New RectangleF(0, 0, r.Height, r.Width), sf)
-                g.Restore(saved)
-            Else
-                g.DrawString(text, font, t, r, sf)
-            End If
+            g.DrawString(text, font, t, r, sf)
         End Using
     End Sub
 
@@ -109,7 +98,7 @@ Public Class StandInTheme
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             e.Graphics.Clear(SystemColors.Control)
             For i As Integer = 0 To Tabs.Count - 1
-                DrawTab(e.Graphics, TabRect(i), Tabs(i).Content.DockHandler.TabText, Tabs(i).Content Is DockPane.ActiveContent, Font, False)
+                DrawTab(e.Graphics, TabRect(i), Tabs(i).Content.DockHandler.TabText, Tabs(i).Content Is DockPane.ActiveContent, Font)
             Next
         End Sub
         Private refreshing As Boolean
@@ -149,71 +138,26 @@ Public Class StandInTheme
         End Sub
     End Class
 
+    ' No window here is ever set to auto-hide, so the strip shows no tabs.
     Private Class AutoHideStrip
         Inherits AutoHideStripBase
         Public Sub New(panel As DockPanel)
             MyBase.New(panel)
-            SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
         End Sub
-        ' All auto-hide tabs with their bounds, side by side along each edge of the DockPanel.
-        Private Iterator Function AllTabs() As IEnumerable(Of Tuple(Of IDockContent, Rectangle, Boolean))
-            For Each state In {DockState.DockTopAutoHide, DockState.DockBottomAutoHide, DockState.DockLeftAutoHide, DockState.DockRightAutoHide}
-                Dim strip As Rectangle = GetTabStripRectangle(state)
-                Dim vertical As Boolean = state = DockState.DockLeftAutoHide OrElse state = DockState.DockRightAutoHide
-                Dim pos As Integer = 2
-                For Each pane As Pane In GetPanes(state)
-                    For Each t As Tab In pane.AutoHideTabs
-                        Dim len As Integer = TextRenderer.MeasureText(t.Content.DockHandler.TabText, Font).Width + 16
-                        Yield Tuple.Create(t.Content, If(vertical, New Rectangle(strip.X, strip.Y + pos, strip.Width, len), New Rectangle(strip.X + pos, strip.Y, len, strip.Height)), vertical)
-                        pos += len + 2
-                    Next
-                    pos += 8
-                Next
-            Next
-        End Function
         Protected Overrides Function MeasureHeight() As Integer
-            Return Font.Height + 10
+            Return 0
         End Function
         Protected Overrides Function GetTabBounds(tab As Tab) As Rectangle
-            Return AllTabs().Where(Function(x) x.Item1 Is tab.Content).Select(Function(x) x.Item2).FirstOrDefault()
+            Return Rectangle.Empty
         End Function
         Protected Overrides Function HitTest(point As Point) As IDockContent
-            Return AllTabs().Where(Function(x) x.Item2.Contains(point)).Select(Function(x) x.Item1).FirstOrDefault()
+            Return Nothing
         End Function
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            e.Graphics.Clear(SystemColors.Control)
-            For Each x In AllTabs()
-                DrawTab(e.Graphics, x.Item2, x.Item1.DockHandler.TabText, x.Item1 Is DockPanel.ActiveAutoHideContent, Font, x.Item3)
-            Next
-        End Sub
         Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
             MyBase.OnLayout(levent)
             ' The strip covers the whole DockPanel and relies on Control.Region to be see-through,
             ' which Mono/X11 ignores on child windows: keep it behind the docked windows there.
             If Win32Helper.IsRunningOnMono AndAlso Parent IsNot Nothing AndAlso Parent.Controls.GetChildIndex(Me) <> Parent.Controls.Count - 1 Then SendToBack()
-        End Sub
-        Protected Overrides Sub OnRefreshChanges()
-            Invalidate()
-        End Sub
-    End Class
-
-    ' The window that slides out of an auto-hide tab: shows only its active pane, splitter on the inner edge.
-    Private Class AutoHideWindow
-        Inherits DockPanel.AutoHideWindowControl
-        Public Sub New(panel As DockPanel)
-            MyBase.New(panel)
-        End Sub
-        Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
-            Select Case DockState
-                Case DockState.DockLeftAutoHide : m_splitter.Dock = DockStyle.Right
-                Case DockState.DockRightAutoHide : m_splitter.Dock = DockStyle.Left
-                Case DockState.DockTopAutoHide : m_splitter.Dock = DockStyle.Bottom
-                Case DockState.DockBottomAutoHide : m_splitter.Dock = DockStyle.Top
-            End Select
-            For Each pane As DockPane In Controls.OfType(Of DockPane)()
-                pane.Bounds = If(pane Is ActivePane, DisplayingRectangle, Rectangle.Empty)
-            Next
-            MyBase.OnLayout(levent)
         End Sub
     End Class
 

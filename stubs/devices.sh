@@ -72,7 +72,7 @@ start() {
 
 app() {
   [ -f "$SHIM" ] || build
-  [ -f "$APPEXE" ] || { echo "$APPEXE not built yet: dotnet build src/EVVIVO.vbproj" >&2; exit 1; }
+  [ -f "$APPEXE" ] || dotnet build "$ROOT/src/EVVIVO.vbproj" -nologo -v q -clp:ErrorsOnly >&2
   PATH="$HERE:$PATH" LD_PRELOAD="$SHIM" MONO_IOMAP=all exec mono "$APPEXE" "$@"
 }
 
