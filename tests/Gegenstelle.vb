@@ -14,7 +14,11 @@ Public Class Gegenstelle
         IO.File.Delete(AppSeite)
         IO.File.Delete(Seite)
         Socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=" & AppSeite & " pty,raw,echo=0,link=" & Seite) With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Socat.Kill()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub()
+                                                            Socat.Kill()
+                                                            IO.File.Delete(AppSeite)
+                                                            IO.File.Delete(Seite)
+                                                        End Sub
         Ui.Until(Function() IO.File.Exists(AppSeite) AndAlso IO.File.Exists(Seite))
         Peer.SerialPort1.PortName = Seite
         Peer.SerialPort1.BaudRate = Baud
