@@ -1,3 +1,4 @@
+<Collection("Ui")>
 Public Class ControllerTests
     Private Const ID As UInt32 = &H421A0B1UI
     Private Const Key As String = "P1-D0421A0B1"

@@ -1,5 +1,6 @@
 Imports WeifenLuo.WinFormsUI.Docking
 
+<Collection("Ui")>
 Public Class MainAppTests
     <Fact>
     Public Sub Start_DocksBothExplorersAndTheLog()

@@ -1,5 +1,6 @@
 Imports System.Reflection
 
+<Collection("Ui")>
 Public Class SensorTests
     Private Shared Stick_ As Gegenstelle
 

@@ -81,3 +81,27 @@ Public Module Ui
         Return App.DockPanel1.Contents.OfType(Of T).ToList
     End Function
 End Module
+
+''' <summary>
+''' All test classes share the one window thread; when they are done, every window is disposed on
+''' it, so no control is left for the finalizer after the display has gone.
+''' </summary>
+<CollectionDefinition("Ui")>
+Public Class UiSammlung
+    Implements ICollectionFixture(Of UiEnde)
+End Class
+
+Public Class UiEnde
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Ui.Run(Sub()
+                   For Each Inhalt In App.DockPanel1.Contents.OfType(Of Form).ToList
+                       Inhalt.Dispose()
+                   Next
+                   App.Dispose()
+                   GC.Collect()
+                   GC.WaitForPendingFinalizers()
+               End Sub)
+    End Sub
+End Class
