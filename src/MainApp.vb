@@ -363,9 +363,14 @@ Public Class MainApp
                     ' Teach-in telegram (DB0 bit 3 clear) that carries its EEP (DB0 bit 7 set).
                     If Werte.Count = 4 AndAlso (Werte(0) And &H88) = &H80 Then
                         Dim Profil As Integer = (Werte(3) >> 2) * 1000 + (((Werte(3) And 3) << 5) Or (Werte(2) >> 3))
-                        Typ = Array.IndexOf({7001, 7002, 6001, 6002, 8001, -1, -1, 9004}, Profil) + 1
-                        If Profil = 7003 Then Typ = 2
-                        If Typ = 0 Then Typ = -1
+                        Select Case Profil
+                            Case 7001 : Typ = 1
+                            Case 7002, 7003 : Typ = 2
+                            Case 6001 : Typ = 3
+                            Case 6002 : Typ = 4
+                            Case 8001 : Typ = 5
+                            Case 9004 : Typ = 8
+                        End Select
                     End If
                 Case &HD1
                     Typ = 6
