@@ -123,6 +123,7 @@ Public Class EnOExpl
             End If
             Index += 1
         Loop Until TempRET Or Index >= 100
+        If Not TempRET Then secure.RLC = SaveRLC
 
         Return TempRET
     End Function

@@ -161,6 +161,7 @@ Public Class Sensor
 				blockcount += 1
 			End If
 		Next
+		If MainForm.SerialPort1.IsOpen Then MainForm.Timer2.Start()
 	End Sub
 	Private Function SensorFirmwareUpdateBlock(firmwareblock As FirmwareBlock, ByVal count As Integer) As UInteger
 		Dim data As New List(Of Byte)

@@ -78,6 +78,7 @@ Public Class SensorTests
     <Fact>
     Public Sub FirmwareImage_GoesOutBlockByBlock()
         Ui.Run(Sub()
+                   Ui.Gateway()
                    Dim Fenster = Öffnen()
                    Dim Bild As New Firmware With {.Name = "app", .Version = "1"}
                    For Block = 0 To 1
@@ -96,8 +97,10 @@ Public Class SensorTests
                    Assert.Equal(1 + 2 * 25, Empfangen.Count)
                    Assert.Equal(Block2.ToArray, Empfangen.Skip(26).ToArray)
                    Assert.Contains(App.FehlerLogger.FehlerListe, Function(z) z.EndsWith("Sensor Block 2 von 2"))
+                   ' Gateway reception goes on by itself once the upload is over.
+                   Ui.Gateway.Erp1(&HF6, {&H70}, &H29C000)
+                   Assert.True(Ui.Until(Function() Not IsNothing(Eintrag("0029C000"))))
                    Fenster.Close()
-                   App.Timer2.Start()
                End Sub)
     End Sub
 

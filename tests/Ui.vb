@@ -77,6 +77,10 @@ Public Module Ui
         Return Gateway_
     End Function
 
+    Public Function Eintrag(ByVal ID As String) As ListViewItem
+        Return Fenster(Of EnOExpl).Single.ListView1.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.SubItems(1).Text = "ID: " & ID)
+    End Function
+
     Public Function Fenster(Of T As WeifenLuo.WinFormsUI.Docking.DockContent)() As List(Of T)
         Return App.DockPanel1.Contents.OfType(Of T).ToList
     End Function
