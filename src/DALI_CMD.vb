@@ -8,11 +8,7 @@ Public Enum DALI_CMD
     CMD_RECALL_MIN_LEVEL = &H6
     CMD_STEP_DOWN_AND_OFF = &H7
     CMD_ON_AND_STEP_UP = &H8
-    ''' <summary>
-    ''' Shares &amp;H8 with CMD_ON_AND_STEP_UP; converting the number back gives only one of these
-    ''' two names.
-    ''' </summary>
-    CMD_ENABLE_DAPC_SEQUENCE = &H8
+    CMD_ENABLE_DAPC_SEQUENCE = &H9
     ''' <summary>
     ''' Base code; the scene number 0–15 is added, so scene 3 is &amp;H13. The store-scene,
     ''' remove-from-scene and group commands below follow the same pattern.

@@ -68,7 +68,7 @@ Public Class EnOExpl
             End Using
             Array.Resize(encrypted, 16)
             Array.Reverse(encrypted)
-            Dim bL As BigInteger = New BigInteger(encrypted)
+            Dim bL As BigInteger = New BigInteger(encrypted.Concat({CByte(0)}).ToArray)
             Array.Reverse(encrypted)
             bL = bL + bL
             K1 = bL.ToByteArray
@@ -78,7 +78,7 @@ Public Class EnOExpl
                 K1(15) = K1(15) Xor 135
             End If
             Array.Reverse(K1)
-            Dim Y As BigInteger = New BigInteger(K1)
+            Dim Y As BigInteger = New BigInteger(K1.Concat({CByte(0)}).ToArray)
             Array.Reverse(K1)
             Y = Y * 2
             K2 = Y.ToByteArray
@@ -102,7 +102,7 @@ Public Class EnOExpl
 
         Dim Index As Byte = 0
         Dim SaveRLC As UInteger = secure.RLC
-        Aes.Create()
+        Aes.Create().Dispose()
         Dim KEY() As Byte = StringToByteArray(secure.Key)
         Dim K2() As Byte = StringToByteArray(secure.K2)
         Parallel.For(0, 7,

@@ -12,12 +12,13 @@ Public Class EnOcean_Frame
     End Sub
 
     ''' <summary>
-    ''' Appends to Data and OptData without clearing them, so each call adds to whatever the lists
-    ''' already hold when the frame is built.
+    ''' Refills Data and OptData, so a frame object can send one command after another.
     ''' </summary>
     Public Sub TransmitDaliFrame(ByVal Dalicmd As UShort, ByVal ID As UInteger)
 
         PacketType = 7
+        Data.Clear()
+        OptData.Clear()
 
         'Id + Datentelegramm
         Data.Add(4)

@@ -503,8 +503,7 @@ Public Class MainApp
 
     Private Sub SensorMenu_Click(sender As Object, e As EventArgs) Handles SensorMenu.Click
         If Aktivieren("Sensor") Then Return
-        ' The window opens the port while loading, where a failure would break the docking; an
-        ' unusable port is logged instead.
+        ' An unusable port is logged, and no window opens that could not reach the stick.
         Try
             Using Probe As New IO.Ports.SerialPort(Sensorport)
                 Probe.Open()

@@ -193,7 +193,7 @@ Public Class ProjExpl
                 Dim aktuellnode As TreeNode() = TreeView1.Nodes.Find(aktuell, True)
                 If aktuellnode.Count > 0 Then
                     aktuellnode(0).Expand()
-                    aktuellnode(0).Parent.Expand()
+                    aktuellnode(0).Parent?.Expand()
                     TreeView1.SelectedNode = aktuellnode(0)
                     aktuell = TreeView1.SelectedNode.Name
                 Else

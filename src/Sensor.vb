@@ -21,10 +21,14 @@ Public Class Sensor
 	End Sub
 
 	Private Sub Sensor_Load(sender As Object, e As EventArgs) Handles Me.Load
-		' Open throws if the configured port is missing or already in use.
+		' A port that is missing or already in use is logged, and the window opens without it.
 		SerialPortSensor.PortName = MainForm.Sensorport
 		SerialPortSensor.BaudRate = 256000
-		SerialPortSensor.Open()
+		Try
+			SerialPortSensor.Open()
+		Catch ex As Exception
+			MainForm.FehlerLogger.Fehler = "Sensor: " & ex.Message
+		End Try
 
 		Timer1.Start()
 	End Sub
@@ -143,6 +147,7 @@ Public Class Sensor
 		auswahldialog.Controls.Add(abbrechenButton)
 		auswahldialog.Controls.Add(okButton)
 		auswahldialog.ShowDialog()
+		auswahldialog.Dispose()
 	End Sub
 
 	Private Sub SensorFirmwareUpdate(firmware As Firmware)
@@ -156,7 +161,7 @@ Public Class Sensor
 
 		For Each firmwareblock In firmware.FirmwareBlocks
 			If ret1 = CByte(0) Then
-				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " - Sensor Block " + CStr(blockcount) + " von " + CStr(firmware.FirmwareBlocks.Count)
+				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - Sensor Block " + CStr(blockcount) + " von " + CStr(firmware.FirmwareBlocks.Count)
 				ret1 = SensorFirmwareUpdateBlock(firmwareblock, blockcount - 1)
 				blockcount += 1
 			End If
@@ -211,18 +216,20 @@ Public Class Sensor
 			' This waits up to about 101 × 50 ms for an "E". Setting i to 100 ends the loop after
 			' this pass. SensorRx is only filled by Timer1_Tick, so bytes appear here only if Wait
 			' lets timer ticks run.
+			Dim antwort As UInteger = 1
 			For i As Integer = 0 To 100
 				MainForm.Wait(50)
 				If SensorRx.Count > 0 Then
 					Dim mybyte As Byte = SensorRx.ElementAt(0)
 					SensorRx.RemoveAt(0)
-					If mybyte = Asc("E"c) Then i = 100
+					If mybyte = Asc("E"c) Then i = 100 : antwort = 0
 				End If
 			Next
 			MainForm.Wait(50)
-			' Every path returns 0, so the caller sends the next block whether or not an "E"
-			' arrived.
-			Return Nothing
+			' Without an "E" the block is logged as failed and 1 tells the caller to send no
+			' further block of this image.
+			If antwort <> 0 Then MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - Sensor Block " + CStr(count + 1) + " Error"
+			Return antwort
 		End If
 		Return Nothing
 	End Function
@@ -233,7 +240,7 @@ Public Class Sensor
 					Dim mybyte As Integer = SerialPortSensor.ReadByte
 
 					SensorRx.Add(CByte(mybyte))
-					MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " Rx: " + Chr(mybyte)
+					MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " Rx: " + Chr(mybyte)
 				Loop
 			End If
 		Catch ex As Exception
@@ -254,7 +261,7 @@ Public Class Sensor
 				' Hex gives uppercase and PadLeft gives 8 digits, so this text matches list
 				' entries, which are uppercased when typed.
 				Dim numbertext As String = Hex(number).PadLeft(8, "0"c)
-				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + "Sensor Done: " + "0x" + numbertext
+				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + "Sensor Done: " + "0x" + numbertext
 				If CheckedListBox1.Items.Contains(numbertext) Then
 					SensorChangeEnable = True
 					' Removing and re-adding moves the entry to the end of the list and shows it
@@ -282,9 +289,10 @@ Public Class Sensor
 					formulartext = formulartext.ToUpper
 					If formulartext.StartsWith("30S") = True Then
 						' A scanned "30S" line holds 8 ID characters: 7 to 14 if "+" is at index
-						' 15, otherwise 3 to 10 if "+" is at index 11. A line too short throws, so
-						' later lines are not read and the text box keeps its text.
-						If formulartext.ElementAt(15) = "+" Then
+						' 15, otherwise 3 to 10 if "+" is at index 11. A line too short for the
+						' second form throws, so later lines are not read and the text box keeps
+						' its text.
+						If formulartext.Length > 15 AndAlso formulartext.ElementAt(15) = "+" Then
 							newidlist.Add(formulartext.Substring(7, 8))
 						ElseIf formulartext.ElementAt(11) = "+" Then
 							newidlist.Add(formulartext.Substring(3, 8))
@@ -307,9 +315,11 @@ Public Class Sensor
 						testnumber = Convert.ToUInt32(newid, 16)
 					Catch ex As Exception
 						MsgBox(MainForm.KeineGültigeAdresseBittenur8stelligeHexadezimaleAdresseneingeben, , Me.Text)
+						Continue For
 					End Try
 				Else
 					MsgBox(MainForm.KeineGültigeAdresseBittenur8stelligeHexadezimaleAdresseneingeben, , Me.Text)
+					Continue For
 				End If
 				MainApp.FehlerLogger.Fehler = newid
 				If CheckedListBox1.Items.Contains(newid) = False Then
@@ -374,7 +384,7 @@ Public Class Sensor
 			idssend.Add(CByte((ids(j) >> (8 * 3)) And &HFF))
 		Next
 		MainApp.FehlerLogger.Fehler = CStr(idssend.Count)
-		MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " - ID Upload Start"
+		MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - ID Upload Start"
 
 		SerialPortSensor.Write("S")
 		SerialPortSensor.Write(idssend.ToArray, 0, idssend.Count)
@@ -390,9 +400,9 @@ Public Class Sensor
 		Next
 
 		If i >= 100 Then
-			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " - ID Upload Done"
+			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - ID Upload Done"
 		Else
-			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " - ID Upload Error"
+			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - ID Upload Error"
 		End If
 	End Sub
 
@@ -464,7 +474,7 @@ Public Class Sensor
 				End If
 
 
-				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " - Sensor USB Stick Upload beendet"
+				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - Sensor USB Stick Upload beendet"
 			End If
 		End If
 
@@ -491,7 +501,7 @@ Public Class Sensor
 
 			SerialPortSensor.Write("T")
 			SerialPortSensor.Write(kr, 0, kr.Count)
-			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadRight(3, "0"c) + " - Forcing : 0x" & CheckedListBox1.SelectedItem
+			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - Forcing : 0x" & CheckedListBox1.SelectedItem
 		End If
 	End Sub
 	Public Function isValidString(ByVal txt As String, ByVal validChars As String) As Boolean

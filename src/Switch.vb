@@ -200,11 +200,12 @@ Public Class Switch
             i = DataGridView1.SelectedCells(0).RowIndex
 
 
-            ' Only the first connection with the same key and trigger is removed. Exit For leaves
-            ' the loop right after Remove so it does not go on over the changed collection.
+            ' Only the first connection with the same key, trigger and function is removed. Exit
+            ' For leaves the loop right after Remove so it does not go on over the changed
+            ' collection.
             For Each Schalterzuweisung In Switch_Daten.Connections
 
-                If DataGridView1.Rows(i).Cells(2).Value = Schalterzuweisung.Key And DataGridView1.Rows(i).Cells(0).Value = Schalterzuweisung.Taster Then
+                If DataGridView1.Rows(i).Cells(2).Value = Schalterzuweisung.Key And DataGridView1.Rows(i).Cells(0).Value = Schalterzuweisung.Taster And DataGridView1.Rows(i).Cells(3).Value = Schalterzuweisung.Funktion Then
                     Switch_Daten.Connections.Remove(Schalterzuweisung)
                     Exit For
                 End If
@@ -239,10 +240,10 @@ Public Class Switch
             If CType(ComboBox1.SelectedItem, Eintrag).Key = "P1-DFFFFFFFF" Then
                 For Each Gerät In MainForm.MainProjekt.Geräte
                     Dim i As Int16 = 0
-                    ' i turns 1 when the test below finds an existing connection for this device
-                    ' with the same trigger and action; the device is then skipped.
+                    ' i turns 1 when the test below finds an existing connection to this device's
+                    ' target with the same trigger and action; the device is then skipped.
                     For Each Schalterzuweisung In Switch_Daten.Connections
-                        If Gerät.Key.Contains(Schalterzuweisung.Key) And ComboBox3.Text = Schalterzuweisung.Taster And ComboBox4.Text = Schalterzuweisung.Funktion Then
+                        If Gerät.Key & ComboBox2.SelectedItem.Key.ToString.Substring(12) = Schalterzuweisung.Key And ComboBox3.Text = Schalterzuweisung.Taster And ComboBox4.Text = Schalterzuweisung.Funktion Then
                             i = 1
                         End If
                     Next
@@ -276,7 +277,7 @@ Public Class Switch
             Else : Dim i As Int16 = 0
                 For Each Schalterzuweisung In Switch_Daten.Connections
                     ' Duplicate check against the chosen target key, trigger and action.
-                    If CBool(ComboBox2.SelectedItem.Key.Contains(Schalterzuweisung.Key) And ComboBox3.Text = Schalterzuweisung.Taster And ComboBox4.Text = Schalterzuweisung.Funktion) Then
+                    If CBool(ComboBox2.SelectedItem.Key = Schalterzuweisung.Key And ComboBox3.Text = Schalterzuweisung.Taster And ComboBox4.Text = Schalterzuweisung.Funktion) Then
                         i = 1
                     End If
                 Next

@@ -23,5 +23,6 @@ Public Class Wait
 
     Private Sub Wait_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         wert1 = ProgressBar1.Value
+        zeit1 = Date.Now.AddSeconds(10)
     End Sub
 End Class

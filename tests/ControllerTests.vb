@@ -37,6 +37,35 @@ Public Class ControllerTests
                    Assert.Equal(4, Neu.Ballastanzahl)
                    Assert.Equal("Ballast_5", Baum.Nodes.Find(Key & "-B05", True).Single.Text)
                    Assert.Equal(Key & "-BB", Baum.Nodes.Find(Key & "-B05", True).Single.Parent.Name)
+                   ' The progress window stays while its progress has not yet changed.
+                   Using Fortschritt As New Global.EVVIVO.Wait
+                       Fortschritt.ProgressBar1.Value = 5
+                       Fortschritt.Show(App)
+                       App.Wait(1500)
+                       Assert.False(Fortschritt.IsDisposed)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddButton_TakesAnAddressWithTheHighBitSet()
+        Ui.Run(Sub()
+                   Ui.NeuesProjekt()
+                   Dim Titel As New List(Of String)
+                   Using Schließen = Ui.Meldungen(Titel), Eingabe As New Timer With {.Interval = 100}
+                       AddHandler Eingabe.Tick, Sub()
+                                                    Dim Dialog = Application.OpenForms.OfType(Of AddEno).SingleOrDefault
+                                                    If IsNothing(Dialog) Then Return
+                                                    Eingabe.Stop()
+                                                    Dialog.TextBox1.Text = "8421A0B1"
+                                                    Dialog.Button2.PerformClick()
+                                                    If Dialog.DialogResult <> DialogResult.OK Then Dialog.Button1.PerformClick()
+                                                End Sub
+                       Eingabe.Start()
+                       Ui.Fenster(Of ProjExpl).Single.ToolStripButton3.PerformClick()
+                   End Using
+                   Assert.Empty(Titel)
+                   Assert.Equal(&H8421A0B1UI, App.MainProjekt.Geräte.Single.ID)
                End Sub)
     End Sub
 

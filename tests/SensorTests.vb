@@ -40,9 +40,16 @@ Public Class SensorTests
     Public Sub ScannedLines_AddIdsAndTheListUploadsAsS()
         Ui.Run(Sub()
                    Dim Fenster = Öffnen()
-                   Fenster.TextBox1.Lines = {"30S12340421062A+1", "0x01823456"}
-                   Gegenstelle.Auslösen(Fenster.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-                   Assert.Equal({"0421062A", "01823456"}, Fenster.CheckedListBox1.Items.Cast(Of String).ToArray)
+                   Dim Titel As New List(Of String)
+                   Using Schließen = Ui.Meldungen(Titel)
+                       Fenster.TextBox1.Lines = {"30S12340421062A+1", "0x01823456", "30S0188C002+12"}
+                       Gegenstelle.Auslösen(Fenster.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                       Fenster.TextBox1.Lines = {"0x0421G62A"}
+                       Gegenstelle.Auslösen(Fenster.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                   End Using
+                   ' Only the line that is not hex is refused, with one message.
+                   Assert.Equal({"0421062A", "01823456", "0188C002"}, Fenster.CheckedListBox1.Items.Cast(Of String).ToArray)
+                   Assert.Equal({Fenster.Text}, Titel)
 
                    Dim Empfangen As New List(Of Byte)
                    Using Antwort = Antworten(Empfangen)
@@ -50,7 +57,7 @@ Public Class SensorTests
                    End Using
                    Assert.EndsWith("ID Upload Done", App.FehlerLogger.FehlerListe.Last)
                    Assert.Equal(129, Empfangen.Count)
-                   Assert.Equal(New Byte() {Asc("S"), &H2A, &H6, &H21, &H4, &H56, &H34, &H82, &H1, 0}, Empfangen.Take(10).ToArray)
+                   Assert.Equal(New Byte() {Asc("S"), &H2A, &H6, &H21, &H4, &H56, &H34, &H82, &H1, &H2, &HC0, &H88, &H1, 0}, Empfangen.Take(14).ToArray)
 
                    Fenster.Button10.PerformClick()
                    Assert.EndsWith("ID Upload Error", App.FehlerLogger.FehlerListe.Last)
@@ -97,6 +104,11 @@ Public Class SensorTests
                    Assert.Equal(1 + 2 * 25, Empfangen.Count)
                    Assert.Equal(Block2.ToArray, Empfangen.Skip(26).ToArray)
                    Assert.Contains(App.FehlerLogger.FehlerListe, Function(z) z.EndsWith("Sensor Block 2 von 2"))
+                   ' Unanswered, the first block is logged as failed and the second is not sent.
+                   Stick.Lesen().Clear()
+                   GetType(Sensor).GetMethod("SensorFirmwareUpdate", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Fenster, {Bild})
+                   Assert.Equal(1 + 25, Stick.Lesen().Count)
+                   Assert.Contains(App.FehlerLogger.FehlerListe, Function(z) z.EndsWith("Sensor Block 1 Error"))
                    ' Gateway reception goes on by itself once the upload is over.
                    Ui.Gateway.Erp1(&HF6, {&H70}, &H29C000)
                    Assert.True(Ui.Until(Function() Not IsNothing(Eintrag("0029C000"))))
@@ -112,6 +124,13 @@ Public Class SensorTests
                    Assert.Empty(Ui.Fenster(Of Sensor))
                    Assert.StartsWith("Sensor: ", App.FehlerLogger.FehlerListe.Last)
                    Assert.Single(Ui.Fenster(Of ProjExpl))
+                   ' The window itself logs a port it cannot open, and still loads.
+                   Dim Anzahl = App.FehlerLogger.FehlerListe.Count
+                   Dim Fenster As New Sensor(App)
+                   Fenster.Show(App.DockPanel1, WeifenLuo.WinFormsUI.Docking.DockState.Document)
+                   Assert.Equal(Anzahl + 1, App.FehlerLogger.FehlerListe.Count)
+                   Assert.True(Fenster.Timer1.Enabled)
+                   Fenster.Close()
                End Sub)
     End Sub
 End Class

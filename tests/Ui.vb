@@ -77,6 +77,21 @@ Public Module Ui
         Return Gateway_
     End Function
 
+    ''' <summary>
+    ''' While it runs, each message box is closed as it opens and its caption kept.
+    ''' </summary>
+    Public Function Meldungen(ByVal Titel As List(Of String)) As Windows.Forms.Timer
+        Dim Takt As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler Takt.Tick, Sub()
+                                  For Each Meldung In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm").ToList
+                                      Titel.Add(Meldung.Text)
+                                      Meldung.Close()
+                                  Next
+                              End Sub
+        Takt.Start()
+        Return Takt
+    End Function
+
     Public Function Eintrag(ByVal ID As String) As ListViewItem
         Return Fenster(Of EnOExpl).Single.ListView1.Items.Cast(Of ListViewItem).FirstOrDefault(Function(i) i.SubItems(1).Text = "ID: " & ID)
     End Function
