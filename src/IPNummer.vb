@@ -7,18 +7,19 @@ Public Class IPnummer
     <XmlIgnore>
     Public Property Wert As String
         Set(value As String)
-            ' Bad input is swallowed. Octets converted before the failure keep their new values
-            ' and the rest keep their old ones. Parts after the fourth are ignored.
+            ' All four octets are converted before any is kept, so bad input throws and leaves
+            ' the old address whole. Parts after the fourth are ignored.
             Try
                 Dim bytes() As String = value.Split(".")
+                Dim octets() As Byte = {bytes(0), bytes(1), bytes(2), bytes(3)}
 
-                IP0_ = bytes(0)
-                IP1_ = bytes(1)
-                IP2_ = bytes(2)
-                IP3_ = bytes(3)
+                IP0_ = octets(0)
+                IP1_ = octets(1)
+                IP2_ = octets(2)
+                IP3_ = octets(3)
 
             Catch ex As Exception
-
+                Throw New ArgumentException(ex.Message, NameOf(value), ex)
             End Try
 
         End Set
