@@ -67,8 +67,8 @@ Public Class Device_Daten_C
 
     ' DE_INDEX_ROOTNODE_REPEATER_BYTE =9
     ' DE_INDEX_ROOTNODE_HIDDEN_BYTE =10
-    Public Repeater As Integer = 99
-    Public Hidden As Integer = VOX.byte99
+    Public Repeater As Integer = Konstanten.Unbekannt
+    Public Hidden As Integer = Konstanten.Unbekannt
 
     ' DE_INDEX_ROOTNODE_STATUS_BYTES =14
     <XML.Serialization.XmlIgnore>
@@ -90,11 +90,11 @@ Public Class Device_Daten_C
     <XML.Serialization.XmlIgnore>
     Public Time As DateTime
 
-    Public CO2Intervall As Integer = VOX.byte99
-    Public PIRIntervall As Integer = VOX.byte99
-    Public LUXIntervall As Integer = VOX.byte99
-    Public SoundIntervall As Integer = VOX.byte99
-    Public SoundSchwell As Integer = VOX.byte99
+    Public CO2Intervall As Integer = Konstanten.Unbekannt
+    Public PIRIntervall As Integer = Konstanten.Unbekannt
+    Public LUXIntervall As Integer = Konstanten.Unbekannt
+    Public SoundIntervall As Integer = Konstanten.Unbekannt
+    Public SoundSchwell As Integer = Konstanten.Unbekannt
 
     ' DE_INDEX_ROOTNODE_STATUS_BYTES =17
     Private Signal_ As Integer

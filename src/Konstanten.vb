@@ -1,6 +1,6 @@
-Public Module VOX
+Public Module Konstanten
     ''' <summary>
     ''' Marks a value that is not known yet.
     ''' </summary>
-    Public Const byte99 As Integer = 99
+    Public Const Unbekannt As Integer = 99
 End Module
