@@ -70,10 +70,10 @@ Public Class EnOcean_Frame
 
             ' Header is data length high, low, optional length, packet type; 6 data and 10
             ' optional bytes give 00 06 0A 07.
-            data_byte = EnOcanPrepareByte((DataLength >> 8) And &HFF, 0)
-            data_byte = EnOcanPrepareByte(DataLength And &HFF, data_byte)
-            data_byte = EnOcanPrepareByte(OptDataLength, data_byte)
-            data_byte = EnOcanPrepareByte(PacketType, data_byte)
+            data_byte = EnOceanPrepareByte((DataLength >> 8) And &HFF, 0)
+            data_byte = EnOceanPrepareByte(DataLength And &HFF, data_byte)
+            data_byte = EnOceanPrepareByte(OptDataLength, data_byte)
+            data_byte = EnOceanPrepareByte(PacketType, data_byte)
 
             ' Feeding a zero byte flushes the last eight message bits out of the shift register
             ' and completes the CRC.
@@ -82,10 +82,10 @@ Public Class EnOcean_Frame
 
             data_byte = 0
             For Each Databyte In Data
-                data_byte = EnOcanPrepareByte(Databyte, data_byte)
+                data_byte = EnOceanPrepareByte(Databyte, data_byte)
             Next
             For Each OptDatabyte In OptData
-                data_byte = EnOcanPrepareByte(OptDatabyte, data_byte)
+                data_byte = EnOceanPrepareByte(OptDatabyte, data_byte)
             Next
             data_byte = crc8_bytecalc(0, data_byte)
             Message.Add(data_byte)
@@ -98,7 +98,7 @@ Public Class EnOcean_Frame
     ''' <summary>
     ''' Appends the byte and folds it into the CRC, so frame content and checksum stay in step.
     ''' </summary>
-    Private Function EnOcanPrepareByte(ByVal datenbyte As Byte, ByVal reg As Byte)
+    Private Function EnOceanPrepareByte(ByVal datenbyte As Byte, ByVal reg As Byte)
         reg = crc8_bytecalc(datenbyte, reg)
         Message.Add(datenbyte)
         Return (reg)
@@ -108,11 +108,11 @@ Public Class EnOcean_Frame
     ''' Shifts bits MSB first through an 8-bit register with polynomial &amp;H07.
     ''' </summary>
     Private Function crc8_bytecalc(ByVal datenbyte As Byte, ByVal reg As Byte)
-        Dim CRCO As Byte
+        Dim Polynom As Byte
         Dim CRCRX As Integer
         Dim i As Integer
 
-        CRCO = &H7
+        Polynom = &H7
         For i = 0 To 7 Step 1
             'write to CRC RX flipflop
             If (reg And &H80) > 0 Then
@@ -134,7 +134,7 @@ Public Class EnOcean_Frame
 
             'control part output flipflop and input flipflop
             If CRCRX = 1 Then
-                reg = reg Xor CRCO
+                reg = reg Xor Polynom
             End If
         Next
         Return (reg)

@@ -60,15 +60,15 @@ Public Class Crc32
         Dim temp As UInt32 = 0
 
         For i As UInteger = 0 To table.Length - 1
-            temp = CType(i, UInteger)
+            temp = i
             For j As Integer = 8 To 1 Step -1
                 If (temp And 1) = 1 Then
-                    temp = CType((temp >> 1) Xor poly, UInteger)
+                    temp = (temp >> 1) Xor poly
                 Else
                     temp = temp >> 1
                 End If
             Next
-            table(CInt(i)) = temp
+            table(i) = temp
         Next
     End Sub
 
@@ -78,8 +78,8 @@ Public Class Crc32
         Dim crc As UInt32 = &HFFFFFFFFUI
         For i As Integer = 0 To bytes.Length - 1
             ' The masked value is at most 255, so the Byte conversion cannot overflow.
-            Dim index As Byte = CType(((crc) And &HFF) Xor bytes(i), Byte)
-            crc = CType(((crc >> 8) Xor table(index)), UInteger)
+            Dim index As Byte = (crc And &HFF) Xor bytes(i)
+            crc = (crc >> 8) Xor table(index)
         Next
         Return Not (crc)
     End Function
