@@ -114,7 +114,7 @@ Public Class Ballast
         Frame.Data.Add(0)
         Frame.Data.Add(71)
         Frame.Data.Add(2 * Ballast_Daten.Adr + 1)
-        Frame.Data.Add(144)
+        Frame.Data.Add(DALI_CMD.CMD_QUERY_STATUS)
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 24 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 16 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 8 And 255))
@@ -137,7 +137,7 @@ Public Class Ballast
         Frame.Data.Add(0)
         Frame.Data.Add(71)
         Frame.Data.Add(2 * Ballast_Daten.Adr + 1)
-        Frame.Data.Add(192)
+        Frame.Data.Add(DALI_CMD.CMD_QUERY_GROUPS_0_7)
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 24 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 16 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 8 And 255))
@@ -160,7 +160,7 @@ Public Class Ballast
         Frame.Data.Add(0)
         Frame.Data.Add(71)
         Frame.Data.Add(2 * Ballast_Daten.Adr + 1)
-        Frame.Data.Add(193)
+        Frame.Data.Add(DALI_CMD.CMD_QUERY_GROUPS_8_15)
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 24 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 16 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 8 And 255))
@@ -192,7 +192,7 @@ Public Class Ballast
         Frame.Data.Add(2 * Ballast_Daten.Adr + 1)
         ' Gruppe must be 0 to 15; only its low four bits reach the command. Gruppe 9 gives 96 Or 9
         ' = 105.
-        Frame.Data.Add((96 Or (Gruppe And 15)))
+        Frame.Data.Add(DALI_CMD.CMD_ADD_TO_GROUP Or (Gruppe And 15))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 24 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 16 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 8 And 255))
@@ -231,7 +231,7 @@ Public Class Ballast
         Frame.Data.Add(71)
         Frame.Data.Add(2 * Ballast_Daten.Adr + 1)
         ' Same layout as adding: Gruppe 9 gives 112 Or 9 = 121.
-        Frame.Data.Add((112 Or (Gruppe And 15)))
+        Frame.Data.Add(DALI_CMD.CMD_REMOVE_FROM_GROUP Or (Gruppe And 15))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 24 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 16 And 255))
         Frame.OptData.Add(CByte(Ballast_Daten.ID >> 8 And 255))
@@ -269,13 +269,13 @@ Public Class Ballast
         ' Bit n of Status sets check box n + 1; And 1 keeps each value at 0 or 1, so no box
         ' becomes Indeterminate. Status 5 checks Zustand and Lampenleistung.
         CheckBox1.CheckState = Status And 1
-        CheckBox2.CheckState = CShort(Status >> 1) And 1
-        CheckBox3.CheckState = CShort(Status >> 2) And 1
-        CheckBox4.CheckState = CShort(Status >> 3) And 1
-        CheckBox5.CheckState = CShort(Status >> 4) And 1
-        CheckBox6.CheckState = CShort(Status >> 5) And 1
-        CheckBox7.CheckState = CShort(Status >> 6) And 1
-        CheckBox8.CheckState = CShort(Status >> 7) And 1
+        CheckBox2.CheckState = (Status >> 1) And 1
+        CheckBox3.CheckState = (Status >> 2) And 1
+        CheckBox4.CheckState = (Status >> 3) And 1
+        CheckBox5.CheckState = (Status >> 4) And 1
+        CheckBox6.CheckState = (Status >> 5) And 1
+        CheckBox7.CheckState = (Status >> 6) And 1
+        CheckBox8.CheckState = (Status >> 7) And 1
     End Sub
     Private Sub setGruppen(ByVal Gruppen As Integer)
         ' Bit n sets "Gruppe n+1"; bits above 15 are ignored. Gruppen 257 checks Gruppe 1 and
