@@ -172,9 +172,9 @@ Public Class Pult
     End Sub
 
     Private Sub VScrollBar_Scroll(ByVal sender As System.Windows.Forms.VScrollBar, ByVal e As System.Windows.Forms.ScrollEventArgs)
-        Dim sgx As String = sender.Name
+        Dim controlName As String = sender.Name
         ' IDs are unique 0..15, so at most one slider matches.
-        Dim id As Byte = Convert.ToByte(sgx.Substring(sgx.Length - 2))
+        Dim id As Byte = Convert.ToByte(controlName.Substring(controlName.Length - 2))
         Dim slider As Slider_C = Nothing
         For Each sl As Slider_C In Pult_Daten.Kanal
             If sl.ID = id Then
@@ -194,8 +194,8 @@ Public Class Pult
     End Sub
 
     Private Sub CheckBox_CheckedChanged(ByVal sender As System.Windows.Forms.CheckBox, ByVal e As System.EventArgs)
-        Dim sgx As String = sender.Name
-        Dim id As Byte = Convert.ToByte(sgx.Substring(sgx.Length - 2))
+        Dim controlName As String = sender.Name
+        Dim id As Byte = Convert.ToByte(controlName.Substring(controlName.Length - 2))
         Dim slider As Slider_C = Nothing
         For Each sl As Slider_C In Pult_Daten.Kanal
             If sl.ID = id Then
@@ -217,8 +217,8 @@ Public Class Pult
     End Sub
 
     Private Sub Timer_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim sgx As Object = sender.Tag
-        Dim id As Byte = Convert.ToByte(sgx.Substring(sgx.Length - 2))
+        Dim timerTag As String = sender.Tag
+        Dim id As Byte = Convert.ToByte(timerTag.Substring(timerTag.Length - 2))
         Dim slider As Slider_C = Nothing
         For Each sl As Slider_C In Pult_Daten.Kanal
             If sl.ID = id Then
@@ -249,8 +249,8 @@ Public Class Pult
     End Sub
 
     Private Sub Button_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim sgx As Object = sender.Name
-        Dim id As Byte = Convert.ToByte(sgx.Substring(sgx.Length - 2))
+        Dim controlName As String = sender.Name
+        Dim id As Byte = Convert.ToByte(controlName.Substring(controlName.Length - 2))
         Dim slider As Slider_C = Nothing
         For Each sl As Slider_C In Pult_Daten.Kanal
             If sl.ID = id Then
@@ -264,14 +264,14 @@ Public Class Pult
                 ' 255 is the DALI MASK value, stored so the group ignores this scene.
                 X = 255
             Else
-                Dim X7 As Integer = 100 - slider.ScrollBar.Value
-                If X7 < 0 Then
-                    X7 = 0
+                Dim Prozent As Integer = 100 - slider.ScrollBar.Value
+                If Prozent < 0 Then
+                    Prozent = 0
                 End If
-                If X7 > 100 Then
-                    X7 = 100
+                If Prozent > 100 Then
+                    Prozent = 100
                 End If
-                X = XtoN(X7)
+                X = XtoN(Prozent)
             End If
 
             Dim enOcean_Frame1 As New EnOcean_Frame(MainForm)
@@ -285,7 +285,7 @@ Public Class Pult
             Dim Gruppe As UInt16 = &H80 Or (slider.ID << 1) + 1
             ' The Or is applied last. Example: ID 3, scene 5 gives 0x8700 | 0x45 = 0x8745,
             ' meaning "store DTR as scene 5".
-            Dim Data As UInt16 = Gruppe << 8 Or &H40 + Szene
+            Dim Data As UInt16 = Gruppe << 8 Or DALI_CMD.CMD_STORE_THE_DTR_AS_SCENE + Szene
             enOcean_Frame2.TransmitDaliFrame(Data, Pult_Daten.ID)
 
         End If
@@ -297,11 +297,11 @@ Public Class Pult
     ''' </summary>
     Private Function XtoN(ByVal X As Byte) As Byte
         Dim N As Byte
-        Dim X7 As Double = 36.626 * Math.Log(CDbl(X)) + 85.333
-        If X7 > 0 Then
-            N = Math.Round(X7)
+        Dim Level As Double = 36.626 * Math.Log(X) + 85.333
+        If Level > 0 Then
+            N = Math.Round(Level)
         Else
-            X7 = 0
+            Level = 0
         End If
         Return N
     End Function
