@@ -45,12 +45,12 @@ Public Class ProjExpl
 
     End Sub
 
-    Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub ProjExpl_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ToolStripButton1.Text = Mainform.auswahllöschen
         ToolStripButton3.Text = Mainform.Hinzufügen
         Timer1.Start()
         ' The label mirrors the project text. Together with the Handles clause on
-        ' Label2_TextChanged, this extra handler makes every change rebuild the tree twice.
+        ' Projektname_TextChanged, this extra handler makes every change rebuild the tree twice.
         projektname.DataBindings.Add("Text", Mainform.MainProjekt, "Text")
 
         AddHandler projektname.TextChanged, AddressOf Label_TextChanged
@@ -59,7 +59,7 @@ Public Class ProjExpl
     Private Sub Label_TextChanged(sender As Object, e As EventArgs)
         UpdateTree()
     End Sub
-    Private Sub Label2_TextChanged(sender As Object, e As System.EventArgs) Handles projektname.TextChanged
+    Private Sub Projektname_TextChanged(sender As Object, e As System.EventArgs) Handles projektname.TextChanged
         UpdateTree()
     End Sub
 
@@ -155,8 +155,8 @@ Public Class ProjExpl
         TreeView1.BeginUpdate()
 
         TreeView1.Nodes.Clear()
-        Dim projkt = Mainform.MainProjekt
-        TreeView1.Nodes.Add(projkt.Key, projkt.Name)
+        Dim projekt = Mainform.MainProjekt
+        TreeView1.Nodes.Add(projekt.Key, projekt.Name)
         For Each ita As Device_Daten_C In Mainform.MainProjekt.Geräte
             ' The project node was added just above, so Find always returns at least one match.
             Dim deviceNode = TreeView1.Nodes.Find(Mainform.MainProjekt.Key, True)(0).Nodes.Add(ita.Key, ita.Name)
@@ -178,7 +178,7 @@ Public Class ProjExpl
                     tti.Nodes.Add(ita.Key + "-T" + ti.ToString.PadLeft(2, "0"), "Timer " & ti)
                 Next
 
-                tti.Nodes.Add(ita.Key + "-T" + CStr(16).ToString.PadLeft(2, "0"), "Timer 16 (Autostart)")
+                tti.Nodes.Add(ita.Key + "-T16", "Timer 16 (Autostart)")
             End If
 
             Dim ballastNode = deviceNode.Nodes.Add(ita.Key + "-BB", "Ballasts")
@@ -251,9 +251,9 @@ Public Class ProjExpl
         ElseIf Level.Count = 3 Then
             If Level(2).Contains("B") Then
                 For Each ita As Device_Daten_C In Mainform.MainProjekt.Geräte
-                    Dim Device = ita.Ballasts.Find(Function(nkey As Ballast_Daten_C) nkey.Key = Key)
-                    If Not IsNothing(Device) Then
-                        newname = Device.Name
+                    Dim BallastDaten = ita.Ballasts.Find(Function(nkey As Ballast_Daten_C) nkey.Key = Key)
+                    If Not IsNothing(BallastDaten) Then
+                        newname = BallastDaten.Name
                         TreeView1.Nodes.Find(Key, True)(0).Text = newname
                     End If
                 Next
