@@ -79,12 +79,12 @@ Public Class Sensor
 			AddHandler .MouseDown, AddressOf Baumansicht_MouseDown
 
 			For Each firmwarepack As FirmwarePack In firmwarefile.FirmwarePacks
-				Dim enaber As Boolean = False
+				Dim hatImages As Boolean = False
 				Dim node As New TreeNode(firmwarepack.Name + " " + firmwarepack.Version)
 				node.Name = "pack"
 
 				For Each firmware As Firmware In firmwarepack.Firmwares
-					enaber = True
+					hatImages = True
 					Dim modeler As Integer = 1
 					Dim authentifizierung As Boolean = True
 					Dim entertainment As Boolean = False
@@ -118,7 +118,7 @@ Public Class Sensor
 					End Select
 				Next
 				' A pack is listed only if it has at least one image.
-				If enaber = True Then .Nodes.Add(node)
+				If hatImages Then .Nodes.Add(node)
 			Next
 			.EndUpdate()
 		End With
@@ -151,7 +151,7 @@ Public Class Sensor
 	End Sub
 
 	Private Sub SensorFirmwareUpdate(firmware As Firmware)
-		Dim ret1 As UInt32 = 0
+		Dim antwort As UInt32 = 0
 		' The counter starts at 1 for the log line. The block sent gets blockcount - 1.
 		Dim blockcount As UInt32 = &H1
 
@@ -160,9 +160,9 @@ Public Class Sensor
 		MainForm.Wait(100)
 
 		For Each firmwareblock In firmware.FirmwareBlocks
-			If ret1 = CByte(0) Then
+			If antwort = 0 Then
 				MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - Sensor Block " + CStr(blockcount) + " von " + CStr(firmware.FirmwareBlocks.Count)
-				ret1 = SensorFirmwareUpdateBlock(firmwareblock, blockcount - 1)
+				antwort = SensorFirmwareUpdateBlock(firmwareblock, blockcount - 1)
 				blockcount += 1
 			End If
 		Next
@@ -198,7 +198,7 @@ Public Class Sensor
 			info.Add(CByte((fwinfo.lengthLZ4 >> (8 * 1)) And &HFF))
 			info.Add(CByte((fwinfo.lengthraw >> (8 * 0)) And &HFF))
 			info.Add(CByte((fwinfo.lengthraw >> (8 * 1)) And &HFF))
-			info.Add(CByte(fwinfo.Blockcount))
+			info.Add(fwinfo.Blockcount)
 
 			MainForm.Timer2.Stop()
 
@@ -311,8 +311,7 @@ Public Class Sensor
 			For Each newid As String In newidlist
 				If isValidString(newid, "0123456789abcdefABCDEF") = True Then
 					Try
-						Dim testnumber As UInt32
-						testnumber = Convert.ToUInt32(newid, 16)
+						Convert.ToUInt32(newid, 16)
 					Catch ex As Exception
 						MsgBox(MainForm.KeineGültigeAdresseBittenur8stelligeHexadezimaleAdresseneingeben, , Me.Text)
 						Continue For
@@ -412,9 +411,9 @@ Public Class Sensor
 		OpenFileDialog1.Filter = "NORDETRA Firmware Package|*.dcp"
 		OpenFileDialog1.FileName = ""
 		If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
-			Dim fileheader() As Byte = My.Computer.FileSystem.ReadAllBytes(OpenFileDialog1.FileName)
+			Dim filebytes() As Byte = My.Computer.FileSystem.ReadAllBytes(OpenFileDialog1.FileName)
 
-			Dim filebytelist As List(Of Byte) = fileheader.ToList
+			Dim filebytelist As List(Of Byte) = filebytes.ToList
 			' The last 4 bytes hold the CRC, most significant byte first. The reverse puts it into
 			' BitConverter's little-endian order, so a file ending 12 34 56 78 gives 0x12345678.
 			Dim crcdateibytes() As Byte = filebytelist.GetRange(filebytelist.Count - 4, 4).ToArray
@@ -424,16 +423,16 @@ Public Class Sensor
 			' excluded from both the checksum and the XML. A file shorter than 10 bytes throws
 			' here.
 			filebytelist.RemoveRange(filebytelist.Count - 10, 10)
-			fileheader = filebytelist.ToArray
+			filebytes = filebytelist.ToArray
 
-			Dim crc32c As New Crc32
-			If crc32c.ComputeChecksum(fileheader) <> crcdatei Then
+			Dim crc As New Crc32
+			If crc.ComputeChecksum(filebytes) <> crcdatei Then
 				MsgBox("Invalid file", , Me.Text)
 				Exit Sub
 			End If
 
 			Dim mstream As New MemoryStream
-			mstream.Write(fileheader, 0, fileheader.Length)
+			mstream.Write(filebytes, 0, filebytes.Length)
 			mstream.Seek(0, SeekOrigin.Begin)
 			Dim xmlserializer As New System.Xml.Serialization.XmlSerializer(firmwarefile.GetType)
 			Try
@@ -497,10 +496,10 @@ Public Class Sensor
 
 
 			' On little-endian Windows, GetBytes gives the same byte order as the ID list upload.
-			Dim kr As Byte() = BitConverter.GetBytes(Convert.ToUInt32(CType(CheckedListBox1.SelectedItem, String), 16))
+			Dim idBytes As Byte() = BitConverter.GetBytes(Convert.ToUInt32(CType(CheckedListBox1.SelectedItem, String), 16))
 
 			SerialPortSensor.Write("T")
-			SerialPortSensor.Write(kr, 0, kr.Count)
+			SerialPortSensor.Write(idBytes, 0, idBytes.Count)
 			MainForm.FehlerLogger.Fehler = CStr(Date.Now) + "." + Date.Now.Millisecond.ToString.PadLeft(3, "0"c) + " - Forcing : 0x" & CheckedListBox1.SelectedItem
 		End If
 	End Sub
