@@ -60,7 +60,7 @@ Public Class EnOExpl
             Using msEncrypt As New MemoryStream()
                 Using csEncrypt As New CryptoStream(msEncrypt, encryptor, CryptoStreamMode.Write)
 
-                    csEncrypt.Write(data.ToArray(), 0, data.ToArray().Length)
+                    csEncrypt.Write(data, 0, data.Length)
                     csEncrypt.FlushFinalBlock()
                     encrypted = msEncrypt.ToArray()
                     IV = aesAlg.IV.ToArray
@@ -98,18 +98,17 @@ Public Class EnOExpl
         Next
     End Sub
     Private Function CheckWindowCMAC(ByVal secure As Eno_Secure, ByVal SensorWert As String) As Boolean
-        Dim TempRET As Boolean
+        Dim gültig As Boolean
 
         Dim Index As Byte = 0
         Dim SaveRLC As UInteger = secure.RLC
-        Aes.Create().Dispose()
         Dim KEY() As Byte = StringToByteArray(secure.Key)
         Dim K2() As Byte = StringToByteArray(secure.K2)
         Parallel.For(0, 7,
           Sub(i)
               Using aesAlg As Aes = Aes.Create()
                   For j As UShort = 0 To 8191
-                      CheckCMAC2(aesAlg, KEY, i * 8192 + j, K2, SensorWert)
+                      CheckCMACForRLC(aesAlg, KEY, i * 8192 + j, K2, SensorWert)
                   Next
               End Using
           End Sub)
@@ -117,17 +116,17 @@ Public Class EnOExpl
 
         secure.RLC = SaveRLC
         Do
-            TempRET = CheckCMAC(secure, SensorWert)
-            If TempRET = False Then
+            gültig = CheckCMAC(secure, SensorWert)
+            If gültig = False Then
                 secure.RLC += 1
             End If
             Index += 1
-        Loop Until TempRET Or Index >= 100
-        If Not TempRET Then secure.RLC = SaveRLC
+        Loop Until gültig Or Index >= 100
+        If Not gültig Then secure.RLC = SaveRLC
 
-        Return TempRET
+        Return gültig
     End Function
-    Private Function CheckCMAC2(ByVal aesAlg As Aes, ByVal Key As Byte(), ByVal RLC As UShort, ByVal K2 As Byte(), ByVal SensorWert As String) As Boolean
+    Private Function CheckCMACForRLC(ByVal aesAlg As Aes, ByVal Key As Byte(), ByVal RLC As UShort, ByVal K2 As Byte(), ByVal SensorWert As String) As Boolean
 
         Dim ListeWindowCMAC As New List(Of Byte)
 
@@ -172,21 +171,15 @@ Public Class EnOExpl
         Using msEncrypt As New MemoryStream()
             Using csEncrypt As New CryptoStream(msEncrypt, encryptor, CryptoStreamMode.Write)
 
-                csEncrypt.Write(ListeWindowCMAC.ToArray(), 0, ListeWindowCMAC.ToArray().Length)
+                csEncrypt.Write(ListeWindowCMAC.ToArray(), 0, ListeWindowCMAC.Count)
                 csEncrypt.FlushFinalBlock()
                 encrypted = msEncrypt.ToArray()
                 IV = aesAlg.IV.ToArray
             End Using
         End Using
         Dim ResultCMAC As String = Hex(encrypted(0)).PadLeft(2, "0") & Hex(encrypted(1)).PadLeft(2, "0") & Hex(encrypted(2)).PadLeft(2, "0")
-        Dim chechsumCMAC As String = Hex(SensorWert.Split(",")(2)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(3)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(4)).PadLeft(2, "0")
-        Dim TempRET As Boolean
-        If ResultCMAC = chechsumCMAC Then
-            TempRET = True
-        Else
-            TempRET = False
-        End If
-        Return TempRET
+        Dim checksumCMAC As String = Hex(SensorWert.Split(",")(2)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(3)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(4)).PadLeft(2, "0")
+        Return ResultCMAC = checksumCMAC
     End Function
     Private Function CheckCMAC(ByVal secure As Eno_Secure, ByVal SensorWert As String) As Boolean
 
@@ -234,25 +227,16 @@ Public Class EnOExpl
             Using msEncrypt As New MemoryStream()
                 Using csEncrypt As New CryptoStream(msEncrypt, encryptor, CryptoStreamMode.Write)
 
-                    csEncrypt.Write(ListeWindowCMAC.ToArray(), 0, ListeWindowCMAC.ToArray().Length)
+                    csEncrypt.Write(ListeWindowCMAC.ToArray(), 0, ListeWindowCMAC.Count)
                     csEncrypt.FlushFinalBlock()
                     encrypted = msEncrypt.ToArray()
                     IV = aesAlg.IV.ToArray
                 End Using
             End Using
         End Using
-        ReDim Preserve encrypted(15)
-        ReDim Preserve encrypted(2)
-
         Dim ResultCMAC As String = Hex(encrypted(0)).PadLeft(2, "0") & Hex(encrypted(1)).PadLeft(2, "0") & Hex(encrypted(2)).PadLeft(2, "0")
-        Dim chechsumCMAC As String = Hex(SensorWert.Split(",")(2)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(3)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(4)).PadLeft(2, "0")
-        Dim TempRET As Boolean
-        If ResultCMAC = chechsumCMAC Then
-            TempRET = True
-        Else
-            TempRET = False
-        End If
-        Return TempRET
+        Dim checksumCMAC As String = Hex(SensorWert.Split(",")(2)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(3)).PadLeft(2, "0") & Hex(SensorWert.Split(",")(4)).PadLeft(2, "0")
+        Return ResultCMAC = checksumCMAC
     End Function
     Private Function GetData(ByVal secure As Eno_Secure, ByVal SensorWert As String) As Byte
         Dim Data() As Byte = {CByte(SensorWert.Split(",")(1))}
@@ -297,7 +281,7 @@ Public Class EnOExpl
             Using msEncrypt As New MemoryStream()
                 Using csEncrypt As New CryptoStream(msEncrypt, encryptor, CryptoStreamMode.Write)
 
-                    csEncrypt.Write(ListeWindowCMAC.ToArray(), 0, ListeWindowCMAC.ToArray().Length)
+                    csEncrypt.Write(ListeWindowCMAC.ToArray(), 0, ListeWindowCMAC.Count)
                     csEncrypt.FlushFinalBlock()
                     encrypted = msEncrypt.ToArray()
                     IV = aesAlg.IV.ToArray
@@ -309,8 +293,8 @@ Public Class EnOExpl
     Public Sub UpdateEnOList(ByVal value As String, ByVal RSSI As Integer, ByVal Typ As Integer, ByVal SensorWert As String)
         'verfügbar -> Anzeige nur der verwendeten RPS Schalter
         Dim set_connection As Integer = 0
-        Static temp_ID As String = ""
-        Static temp_value As String
+        Static TeachInDaten As String = ""
+        Static TeachInID As String
         Dim secure_temp As Eno_Secure
         For Each Item As Object In ListView1.Items
             If Item.SubItems.Item(1).Text.Contains(value) Then
@@ -575,15 +559,15 @@ Public Class EnOExpl
             End If
         Next
         If Not set_connection = 1 And Typ >= 0 Then
-            Dim DiverterItem As System.Windows.Forms.ListViewItem
+            Dim newItem As System.Windows.Forms.ListViewItem
 
             If Typ = 10 Then
                 If (SensorWert.Split(",")(0) = 36 Or SensorWert.Split(",")(0) = 37) Then
-                    temp_ID = SensorWert
-                    temp_value = value
+                    TeachInDaten = SensorWert
+                    TeachInID = value
                     Exit Sub
-                ElseIf SensorWert.Split(",")(0) = 64 AndAlso temp_value = value Then
-                    SensorWert = temp_ID & SensorWert.Remove(0, SensorWert.Split(",")(0).Length + 1)
+                ElseIf SensorWert.Split(",")(0) = 64 AndAlso TeachInID = value Then
+                    SensorWert = TeachInDaten & SensorWert.Remove(0, SensorWert.Split(",")(0).Length + 1)
                 Else
                     Exit Sub
                 End If
@@ -610,56 +594,56 @@ Public Class EnOExpl
                 End If
             End If
             ListView1.BeginUpdate()
-            DiverterItem = ListView1.Items.Add(value)
+            newItem = ListView1.Items.Add(value)
 
             For Each oItem As Object In ListView1.Groups
                 If oItem.Name = Me.MainForm.Verfügbar Then
-                    DiverterItem.Group = oItem
+                    newItem.Group = oItem
                 End If
             Next
-            DiverterItem.SubItems.Add("ID: " & value)
-            DiverterItem.SubItems.Add((-RSSI).ToString & " " & "dBm")
-            DiverterItem.SubItems.Add(Me.MainForm.Beschreibung)
+            newItem.SubItems.Add("ID: " & value)
+            newItem.SubItems.Add((-RSSI).ToString & " " & "dBm")
+            newItem.SubItems.Add(Me.MainForm.Beschreibung)
             Select Case Typ
                 Case 0
-                    DiverterItem.ImageIndex = 0 '1
-                    DiverterItem.SubItems.Add(Me.MainForm.Schalter)
+                    newItem.ImageIndex = 0 '1
+                    newItem.SubItems.Add(Me.MainForm.Schalter)
                 Case 1
-                    DiverterItem.ImageIndex = 2 '3
-                    DiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
+                    newItem.ImageIndex = 2 '3
+                    newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
                 Case 2
-                    DiverterItem.ImageIndex = 2 '3
-                    DiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
+                    newItem.ImageIndex = 2 '3
+                    newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
                 Case 3
-                    DiverterItem.ImageIndex = 4 '5
-                    DiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
-                    DiverterItem.SubItems(3).Text = "30000 " & "Lux"
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
+                    newItem.SubItems(3).Text = "30000 " & "Lux"
                 Case 4
-                    DiverterItem.ImageIndex = 4 '5
-                    DiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
-                    DiverterItem.SubItems(3).Text = "1000 " & "Lux"
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
+                    newItem.SubItems(3).Text = "1000 " & "Lux"
                 Case 5
-                    DiverterItem.ImageIndex = 4 '5
-                    DiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
-                    DiverterItem.SubItems(3).Text = "2000 " & "Lux"
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
+                    newItem.SubItems(3).Text = "2000 " & "Lux"
                 Case 6
-                    DiverterItem.ImageIndex = 4 '5
-                    DiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
-                    DiverterItem.SubItems(3).Text = "? " & "Lux"
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
+                    newItem.SubItems(3).Text = "? " & "Lux"
                 Case 7
-                    DiverterItem.ImageIndex = 4 '5
-                    DiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
-                    DiverterItem.SubItems(3).Text = "100K" & " " & "Lux"
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
+                    newItem.SubItems(3).Text = "100K" & " " & "Lux"
                 Case 8
-                    DiverterItem.ImageIndex = 8 '9
-                    DiverterItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
-                    DiverterItem.SubItems(3).Text = "0-2550ppm CO2"
+                    newItem.ImageIndex = 8 '9
+                    newItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
+                    newItem.SubItems(3).Text = "0-2550ppm CO2"
                 Case 10
-                    DiverterItem.ImageIndex = 6 '7
-                    DiverterItem.SubItems.Add("Sicherer Schalter")
-                    DiverterItem.SubItems(3).Text = "Sicherer Schalter"
+                    newItem.ImageIndex = 6 '7
+                    newItem.SubItems.Add("Sicherer Schalter")
+                    newItem.SubItems(3).Text = "Sicherer Schalter"
             End Select
-            DiverterItem.SubItems.Add("-")
+            newItem.SubItems.Add("-")
             ListView1.Sort()
             ListView1.EndUpdate()
         End If
@@ -691,9 +675,7 @@ Public Class EnOExpl
             Else
                 Dim selSwitch As EnO_Switch_Daten_C = Me.Switch.Find(Function(skey As EnO_Switch_Daten_C) (skey.ID = CUInt("&H" & ListView1.SelectedItems(0).SubItems.Item(1).Text.Remove(0, 4))))
 
-                Dim EntferneMich As MessageBoxButtons
-                EntferneMich = MessageBoxButtons.OKCancel
-                If (MessageBox.Show(Me.MainForm.Wirklichentfernen, selSwitch.Name, EntferneMich) = System.Windows.Forms.DialogResult.OK) Then
+                If (MessageBox.Show(Me.MainForm.Wirklichentfernen, selSwitch.Name, MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.OK) Then
                     For Each oItem As Object In ListView1.Groups
                         If oItem.Name = Me.MainForm.Verfügbar Then
                             ListView1.SelectedItems(0).Group = oItem
@@ -857,44 +839,44 @@ Public Class EnOExpl
         ListView1.BeginUpdate()
         ListView1.Items.Clear()
         For Each valueEnO As EnO_Switch_Daten_C In Me.Switch
-            Dim newDiverterItem As System.Windows.Forms.ListViewItem = ListView1.Items.Add(valueEnO.Name)
+            Dim newItem As System.Windows.Forms.ListViewItem = ListView1.Items.Add(valueEnO.Name)
             For Each oItem As Object In ListView1.Groups
                 If oItem.Name = Me.MainForm.Projektiert Then
-                    newDiverterItem.Group = oItem
+                    newItem.Group = oItem
                 End If
             Next
-            newDiverterItem.SubItems.Add("ID: " & Hex(valueEnO.ID).ToString.PadLeft(8, "0"))
-            newDiverterItem.SubItems.Add("")
-            newDiverterItem.SubItems.Add(valueEnO.Description)
+            newItem.SubItems.Add("ID: " & Hex(valueEnO.ID).PadLeft(8, "0"))
+            newItem.SubItems.Add("")
+            newItem.SubItems.Add(valueEnO.Description)
             If valueEnO.Type = "Schalter" Or valueEnO.Type = "Switch" Then
-                newDiverterItem.ImageIndex = 0 '1
-                newDiverterItem.SubItems.Add(Me.MainForm.Schalter)
+                newItem.ImageIndex = 0 '1
+                newItem.SubItems.Add(Me.MainForm.Schalter)
             ElseIf valueEnO.Type = "Bewegungsmelder_Typ1" Or valueEnO.Type = "Motion detector_typ1" Then
-                newDiverterItem.ImageIndex = 2 '3
-                newDiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
+                newItem.ImageIndex = 2 '3
+                newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
             ElseIf valueEnO.Type = "Bewegungsmelder_Typ2" Or valueEnO.Type = "Motion detector_typ2" Then
-                newDiverterItem.ImageIndex = 2 '3
-                newDiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
+                newItem.ImageIndex = 2 '3
+                newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ1" Or valueEnO.Type = "Brightness sensor_typ1" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ2" Or valueEnO.Type = "Brightness sensor_typ2" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ3" Or valueEnO.Type = "Brightness sensor_typ3" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ4" Or valueEnO.Type = "Brightness sensor_typ4" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ5" Or valueEnO.Type = "Brightness sensor_typ5" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
             ElseIf valueEnO.Type = "CO2 Sensor_Typ1" Or valueEnO.Type = "CO2 sensor_typ1" Then
-                newDiverterItem.ImageIndex = 8 '9
-                newDiverterItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
+                newItem.ImageIndex = 8 '9
+                newItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
             End If
-            newDiverterItem.SubItems.Add("-")
+            newItem.SubItems.Add("-")
         Next
         ListView1.Sort()
         ListView1.EndUpdate()
@@ -904,44 +886,44 @@ Public Class EnOExpl
         ListView1.BeginUpdate()
         ListView1.Items.Clear()
         For Each valueEnO As EnO_Switch_Daten_C In Me.Switch
-            Dim newDiverterItem As System.Windows.Forms.ListViewItem = ListView1.Items.Add(valueEnO.Name)
+            Dim newItem As System.Windows.Forms.ListViewItem = ListView1.Items.Add(valueEnO.Name)
             For Each oItem As Object In ListView1.Groups
                 If oItem.Name = Me.MainForm.Projektiert Then
-                    newDiverterItem.Group = oItem
+                    newItem.Group = oItem
                 End If
             Next
-            newDiverterItem.SubItems.Add("ID: " & Hex(valueEnO.ID).ToString.PadLeft(8, "0"))
-            newDiverterItem.SubItems.Add("")
-            newDiverterItem.SubItems.Add(valueEnO.Description)
+            newItem.SubItems.Add("ID: " & Hex(valueEnO.ID).PadLeft(8, "0"))
+            newItem.SubItems.Add("")
+            newItem.SubItems.Add(valueEnO.Description)
             If valueEnO.Type = "Schalter" Or valueEnO.Type = "Switch" Then
-                newDiverterItem.ImageIndex = 0 '1
-                newDiverterItem.SubItems.Add(Me.MainForm.Schalter)
+                newItem.ImageIndex = 0 '1
+                newItem.SubItems.Add(Me.MainForm.Schalter)
             ElseIf valueEnO.Type = "Bewegungsmelder_Typ1" Or valueEnO.Type = "Motion detector_typ1" Then
-                newDiverterItem.ImageIndex = 2 '3
-                newDiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
+                newItem.ImageIndex = 2 '3
+                newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
             ElseIf valueEnO.Type = "Bewegungsmelder_Typ2" Or valueEnO.Type = "Motion detector_typ2" Then
-                newDiverterItem.ImageIndex = 2 '3
-                newDiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
+                newItem.ImageIndex = 2 '3
+                newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ1" Or valueEnO.Type = "Brightness sensor_typ1" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ2" Or valueEnO.Type = "Brightness sensor_typ2" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ3" Or valueEnO.Type = "Brightness sensor_typ3" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ4" Or valueEnO.Type = "Brightness sensor_typ4" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
             ElseIf valueEnO.Type = "Helligkeitssensor_Typ5" Or valueEnO.Type = "Brightness sensor_typ5" Then
-                newDiverterItem.ImageIndex = 4 '5
-                newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
+                newItem.ImageIndex = 4 '5
+                newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
             ElseIf valueEnO.Type = "CO2 Sensor_Typ1" Or valueEnO.Type = "CO2 sensor_typ1" Then
-                newDiverterItem.ImageIndex = 8 '9
-                newDiverterItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
+                newItem.ImageIndex = 8 '9
+                newItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
             End If
-            newDiverterItem.SubItems.Add("-")
+            newItem.SubItems.Add("-")
         Next
         ListView1.Sort()
         ListView1.EndUpdate()
@@ -1003,74 +985,74 @@ Public Class EnOExpl
         ListView1.BeginUpdate()
         ListView1.Items.Clear()
         For Each valueEnO As EnO_Switch_Daten_C In Me.Switch
-            Dim faktor_ As Boolean = False
+            Dim anzeigen As Boolean = False
             If (valueEnO.Type = "Schalter" Or valueEnO.Type = "Switch") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 1) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Bewegungsmelder_Typ1" Or valueEnO.Type = "Motion detector_typ1") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 2) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Bewegungsmelder_Typ2" Or valueEnO.Type = "Motion detector_typ2") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 3) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Helligkeitssensor_Typ1" Or valueEnO.Type = "Brightness sensor_typ1") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 4) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Helligkeitssensor_Typ2" Or valueEnO.Type = "Brightness sensor_typ2") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 5) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Helligkeitssensor_Typ3" Or valueEnO.Type = "Brightness sensor_typ3") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 6) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Helligkeitssensor_Typ4" Or valueEnO.Type = "Brightness sensor_typ4") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 7) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "Helligkeitssensor_Typ5" Or valueEnO.Type = "Brightness sensor_typ5") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 8) Then
-                faktor_ = True
+                anzeigen = True
             End If
             If (valueEnO.Type = "CO2 Sensor_Typ1" Or valueEnO.Type = "CO2 sensor_typ1") And (ToolStripComboBox1.SelectedIndex = 0 Or ToolStripComboBox1.SelectedIndex = 9) Then
-                faktor_ = True
+                anzeigen = True
             End If
 
-            If faktor_ Then
-                Dim newDiverterItem As System.Windows.Forms.ListViewItem = ListView1.Items.Add(valueEnO.Name)
+            If anzeigen Then
+                Dim newItem As System.Windows.Forms.ListViewItem = ListView1.Items.Add(valueEnO.Name)
                 For Each oItem As Object In ListView1.Groups
                     If oItem.Name = Me.MainForm.Projektiert Then
-                        newDiverterItem.Group = oItem
+                        newItem.Group = oItem
                     End If
                 Next
-                newDiverterItem.SubItems.Add("ID: " & Hex(valueEnO.ID).ToString.PadLeft(8, "0"))
-                newDiverterItem.SubItems.Add("")
-                newDiverterItem.SubItems.Add(valueEnO.Description)
+                newItem.SubItems.Add("ID: " & Hex(valueEnO.ID).PadLeft(8, "0"))
+                newItem.SubItems.Add("")
+                newItem.SubItems.Add(valueEnO.Description)
                 If valueEnO.Type = "Schalter" Or valueEnO.Type = "Switch" Then
-                    newDiverterItem.ImageIndex = 0 '1
-                    newDiverterItem.SubItems.Add(Me.MainForm.Schalter)
+                    newItem.ImageIndex = 0 '1
+                    newItem.SubItems.Add(Me.MainForm.Schalter)
                 ElseIf valueEnO.Type = "Bewegungsmelder_Typ1" Or valueEnO.Type = "Motion detector_typ1" Then
-                    newDiverterItem.ImageIndex = 2 '3
-                    newDiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
+                    newItem.ImageIndex = 2 '3
+                    newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ1)
                 ElseIf valueEnO.Type = "Bewegungsmelder_Typ2" Or valueEnO.Type = "Motion detector_typ2" Then
-                    newDiverterItem.ImageIndex = 2 '3
-                    newDiverterItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
+                    newItem.ImageIndex = 2 '3
+                    newItem.SubItems.Add(Me.MainForm.Bewegungsmelder_Typ2)
                 ElseIf valueEnO.Type = "Helligkeitssensor_Typ1" Or valueEnO.Type = "Brightness sensor_typ1" Then
-                    newDiverterItem.ImageIndex = 4 '5
-                    newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ1)
                 ElseIf valueEnO.Type = "Helligkeitssensor_Typ2" Or valueEnO.Type = "Brightness sensor_typ2" Then
-                    newDiverterItem.ImageIndex = 4 '5
-                    newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ2)
                 ElseIf valueEnO.Type = "Helligkeitssensor_Typ3" Or valueEnO.Type = "Brightness sensor_typ3" Then
-                    newDiverterItem.ImageIndex = 4 '5
-                    newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ3)
                 ElseIf valueEnO.Type = "Helligkeitssensor_Typ4" Or valueEnO.Type = "Brightness sensor_typ4" Then
-                    newDiverterItem.ImageIndex = 4 '5
-                    newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ4)
                 ElseIf valueEnO.Type = "Helligkeitssensor_Typ5" Or valueEnO.Type = "Brightness sensor_typ5" Then
-                    newDiverterItem.ImageIndex = 4 '5
-                    newDiverterItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
+                    newItem.ImageIndex = 4 '5
+                    newItem.SubItems.Add(Me.MainForm.Helligkeitssensor_Typ5)
                 ElseIf valueEnO.Type = "CO2 Sensor_Typ1" Or valueEnO.Type = "CO2 sensor_typ1" Then
-                    newDiverterItem.ImageIndex = 8 '9
-                    newDiverterItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
+                    newItem.ImageIndex = 8 '9
+                    newItem.SubItems.Add(Me.MainForm.CO2sensor_Typ1)
                 End If
-                newDiverterItem.SubItems.Add("-")
+                newItem.SubItems.Add("-")
             End If
         Next
         ListView1.Sort()
