@@ -27,7 +27,7 @@ Public Class Switch
 
 
         Me.TabPageContextMenuStrip = ContextMenuStrip1
-        TestToolStripMenuItem.Text = MainForm.AlleSchließen
+        AlleSchließenToolStripMenuItem.Text = MainForm.AlleSchließen
         ToolStripMenuItem2.Text = MainForm.ZielordnerÖffnen
 
         GroupBox1.Text = MainForm.Zuweisungsliste
@@ -274,10 +274,11 @@ Public Class Switch
                         Switch_Daten.Connections.Add(Schalterzuweisung)
                     End If
                 Next
-            Else : Dim i As Int16 = 0
+            Else
+                Dim i As Int16 = 0
                 For Each Schalterzuweisung In Switch_Daten.Connections
                     ' Duplicate check against the chosen target key, trigger and action.
-                    If CBool(ComboBox2.SelectedItem.Key = Schalterzuweisung.Key And ComboBox3.Text = Schalterzuweisung.Taster And ComboBox4.Text = Schalterzuweisung.Funktion) Then
+                    If ComboBox2.SelectedItem.Key = Schalterzuweisung.Key And ComboBox3.Text = Schalterzuweisung.Taster And ComboBox4.Text = Schalterzuweisung.Funktion Then
                         i = 1
                     End If
                 Next
@@ -311,17 +312,17 @@ Public Class Switch
 
         ' Rebuilt from Switch_Daten.Connections on every call. The grid is read-only, so all edits
         ' go through the connection list.
-        Dim Shalterzuweisungen As New DataTable
+        Dim Schalterzuweisungen As New DataTable
         Dim GerätName As String = ""
 
         ' Button1 and the click handlers rely on this column order by index: 0 trigger, 1 device
         ' name, 2 key, 3 function, 4 target, 5 argument.
-        Shalterzuweisungen.Columns.Add(MainForm.Auslöser)
-        Shalterzuweisungen.Columns.Add(MainForm.Steuerung)
-        Shalterzuweisungen.Columns.Add(MainForm.Kurzadresse)
-        Shalterzuweisungen.Columns.Add(MainForm.Funktion)
-        Shalterzuweisungen.Columns.Add(MainForm.ZielBallast)
-        Shalterzuweisungen.Columns.Add(MainForm.Argument)
+        Schalterzuweisungen.Columns.Add(MainForm.Auslöser)
+        Schalterzuweisungen.Columns.Add(MainForm.Steuerung)
+        Schalterzuweisungen.Columns.Add(MainForm.Kurzadresse)
+        Schalterzuweisungen.Columns.Add(MainForm.Funktion)
+        Schalterzuweisungen.Columns.Add(MainForm.ZielBallast)
+        Schalterzuweisungen.Columns.Add(MainForm.Argument)
 
         For Each Schalterzuweisung In Switch_Daten.Connections
             If MainForm.MainProjekt.Geräte.Count > 0 Then
@@ -333,16 +334,16 @@ Public Class Switch
                     End If
                 Next
             End If
-            Dim row As DataRow = Shalterzuweisungen.NewRow
+            Dim row As DataRow = Schalterzuweisungen.NewRow
             row(0) = Schalterzuweisung.Taster
             row(1) = GerätName
             row(2) = Schalterzuweisung.Key
             row(3) = Schalterzuweisung.Funktion
             row(4) = Schalterzuweisung.Name
             row(5) = Schalterzuweisung.Argument
-            Shalterzuweisungen.Rows.Add(row)
+            Schalterzuweisungen.Rows.Add(row)
         Next
-        DataGridView1.DataSource = Shalterzuweisungen
+        DataGridView1.DataSource = Schalterzuweisungen
         ' Column 2 holds the connection key. It stays in the table because Button1 matches on it,
         ' but it is hidden from view.
         DataGridView1.Columns(2).Visible = False
@@ -366,13 +367,14 @@ Public Class Switch
                 Ballast.Name = "Ballast_" & i
                 ' Keys are padded to two digits, so ballast 5 gives "P1-DFFFFFFFF-B05".
                 Ballast.Key = "P1-DFFFFFFFF-B" & i.ToString.PadLeft(2, "0")
-                Ballast.ID = "&HFFFFFFFF"
+                Ballast.ID = &HFFFFFFFFUI
                 Ballast.Adr = i
                 Ballast.Status = 0
                 Gerät.Ballasts.Add(Ballast)
             Next
 
-        Else : Gerät = MainForm.MainProjekt.Geräte.Find(Function(key) key.Key = CType(ComboBox1.SelectedItem, Eintrag).Key)
+        Else
+            Gerät = MainForm.MainProjekt.Geräte.Find(Function(key) key.Key = CType(ComboBox1.SelectedItem, Eintrag).Key)
         End If
 
 
@@ -385,7 +387,7 @@ Public Class Switch
                 ' shares key "-T16".
                 ComboBox2.Items.Add(New Eintrag("Timer " & i, Gerät.Key & "-T" & i.ToString.PadLeft(2, "0")))
             Next
-            ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T" & "16".ToString.PadLeft(2, "0")))
+            ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T16"))
 
         ElseIf ComboBox4.SelectedItem = "Stoppe Timer" Or ComboBox4.SelectedItem = "Stop timer" Then
 
@@ -394,7 +396,7 @@ Public Class Switch
             For i = 1 To 15
                 ComboBox2.Items.Add(New Eintrag("Timer " & i, Gerät.Key & "-T" & i.ToString.PadLeft(2, "0")))
             Next
-            ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T" & "16".ToString.PadLeft(2, "0")))
+            ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T16"))
 
         ElseIf ComboBox4.SelectedItem = "Starte Bewegungsmelder" Or ComboBox4.SelectedItem = "Stoppe Bewegungsmelder" Or ComboBox4.SelectedItem = "Start motion detector" Or ComboBox4.SelectedItem = "Stop motion detector" Then
 
@@ -404,7 +406,7 @@ Public Class Switch
                     ' The key is the device key, "-MEL" and the sensor ID in hex padded to 8
                     ' digits; ID &H1A2B gives "-MEL00001A2B". The display text shows the unpadded
                     ' hex.
-                    ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-MEL" & Hex(Schalter.ID).ToString.PadLeft(8, "0")))
+                    ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-MEL" & Hex(Schalter.ID).PadLeft(8, "0")))
                 End If
 
             Next
@@ -421,7 +423,7 @@ Public Class Switch
                     Schalter.Type = "Brightness sensor_typ4" Or
                     Schalter.Type = "Brightness sensor_typ5" Then
                     ' Built the same way as for motion detectors, with "-LIG".
-                    ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-LIG" & Hex(Schalter.ID).ToString.PadLeft(8, "0")))
+                    ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-LIG" & Hex(Schalter.ID).PadLeft(8, "0")))
                 End If
 
             Next
@@ -574,13 +576,14 @@ Public Class Switch
                     Dim Ballast As New Ballast_Daten_C
                     Ballast.Name = "Ballast_" & i
                     Ballast.Key = "P1-DFFFFFFFF-B" & i.ToString.PadLeft(2, "0")
-                    Ballast.ID = "&HFFFFFFFF"
+                    Ballast.ID = &HFFFFFFFFUI
                     Ballast.Adr = i
                     Ballast.Status = 0
                     Gerät.Ballasts.Add(Ballast)
                 Next
 
-            Else : Gerät = MainForm.MainProjekt.Geräte.Find(Function(key) key.Key = CType(ComboBox1.SelectedItem, Eintrag).Key)
+            Else
+                Gerät = MainForm.MainProjekt.Geräte.Find(Function(key) key.Key = CType(ComboBox1.SelectedItem, Eintrag).Key)
             End If
 
             If IsNothing(ComboBox5.SelectedItem) Then
@@ -593,7 +596,7 @@ Public Class Switch
                 For i = 1 To 16
                     ComboBox2.Items.Add(New Eintrag("Timer " & i, Gerät.Key & "-T" & i.ToString.PadLeft(2, "0")))
                 Next
-                ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T" & "16".ToString.PadLeft(2, "0")))
+                ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T16"))
 
                 If Switch_Daten.Type = "Helligkeitssensor_Typ1" Or
             Switch_Daten.Type = "Helligkeitssensor_Typ2" Or
@@ -634,7 +637,7 @@ Public Class Switch
                 For i = 1 To 15
                     ComboBox2.Items.Add(New Eintrag("Timer " & i, Gerät.Key & "-T" & i.ToString.PadLeft(2, "0")))
                 Next
-                ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T" & "16".ToString.PadLeft(2, "0")))
+                ComboBox2.Items.Add(New Eintrag("Timer 16 (Autostart)", Gerät.Key & "-T16"))
 
                 If Switch_Daten.Type = "Helligkeitssensor_Typ1" Or
             Switch_Daten.Type = "Helligkeitssensor_Typ2" Or
@@ -665,7 +668,7 @@ Public Class Switch
                 Chart1.Visible = False
                 For Each Schalter In MainForm.MainProjekt.EnOcean.Switch
                     If Schalter.Type = "Bewegungsmelder_Typ1" Or Schalter.Type = "Bewegungsmelder_Typ2" Or Schalter.Type = "Motion detector_typ1" Or Schalter.Type = "Motion detector_typ2" Then
-                        ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-MEL" & Hex(Schalter.ID).ToString.PadLeft(8, "0")))
+                        ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-MEL" & Hex(Schalter.ID).PadLeft(8, "0")))
                     End If
 
                 Next
@@ -706,7 +709,7 @@ Public Class Switch
             Schalter.Type = "Brightness sensor_typ4" Or
             Schalter.Type = "Brightness sensor_typ5" Then
 
-                        ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-LIG" & Hex(Schalter.ID).ToString.PadLeft(8, "0")))
+                        ComboBox2.Items.Add(New Eintrag(Schalter.Name & " (" & Hex(Schalter.ID) & ")", Gerät.Key & "-LIG" & Hex(Schalter.ID).PadLeft(8, "0")))
                     End If
 
                 Next
@@ -829,7 +832,7 @@ Public Class Switch
                     For i = 0 To 254
                         ' Each entry reads "i - p%", the raw level with its NtoX percentage, for
                         ' example "254 - 100%".
-                        ComboBox5.Items.Add(i & " - " & NtoX(CType(i, Byte)).ToString & "%")
+                        ComboBox5.Items.Add(i & " - " & NtoX(i).ToString & "%")
                     Next
                     ComboBox5.SelectedIndex = 0
                     ComboBox5.Visible = True
@@ -861,7 +864,7 @@ Public Class Switch
                     ' Level list.
                     ComboBox5.Items.Add("OFF")
                     For i = 0 To 254
-                        ComboBox5.Items.Add(i & " - " & NtoX(CType(i, Byte)).ToString & "%")
+                        ComboBox5.Items.Add(i & " - " & NtoX(i).ToString & "%")
                     Next
                     ComboBox5.SelectedIndex = 0
                     ComboBox5.Visible = True
@@ -929,7 +932,7 @@ Public Class Switch
                     ElseIf ComboBox4.SelectedItem = "Level" Then
                         ComboBox5.Items.Clear()
                         For i = 0 To 254
-                            ComboBox5.Items.Add(i & " - " & NtoX(CType(i, Byte)).ToString & "%")
+                            ComboBox5.Items.Add(i & " - " & NtoX(i).ToString & "%")
                         Next
                         ComboBox5.SelectedIndex = 0
                         ComboBox5.Visible = True
@@ -1099,7 +1102,8 @@ Public Class Switch
     Private Function NtoX(ByVal N As Byte) As Byte
         If N = 0 Then
             NtoX = 0
-        Else : NtoX = 10 ^ ((N - 1) / 84.33333333333333 - 1)
+        Else
+            NtoX = 10 ^ ((N - 1) / 84.33333333333333 - 1)
         End If
     End Function
     ''' <summary>
@@ -1108,11 +1112,11 @@ Public Class Switch
     ''' </summary>
     Private Sub Refreshchart()
 
-        Dim Y_min As Double
-        Dim Y_max As Double
+        Dim Offset As Double
+        Dim Anstieg As Double
 
-        Dim X_Minimum As UInt32
-        Dim X_Maximum As UInt32
+        Dim Untergrenze As UInt32
+        Dim Obergrenze As UInt32
         Dim Gerät_Key As String
         Dim Ballast_Key As String
         Try
@@ -1120,10 +1124,10 @@ Public Class Switch
             ' and ComboBox5 holds the slope text, and the part after the first colon of each
             ' becomes offset and slope. Any other action or argument leaves the chart untouched.
             If ComboBox4.SelectedItem.ToString.Split(":").Length > 1 And ComboBox5.SelectedItem.ToString.Split(":").Length > 1 Then
-                Y_min = ComboBox4.SelectedItem.ToString.Split(":")(1)
-                Y_max = ComboBox5.SelectedItem.ToString.Split(":")(1)
-                X_Minimum = 1
-                X_Maximum = 100
+                Offset = ComboBox4.SelectedItem.ToString.Split(":")(1)
+                Anstieg = ComboBox5.SelectedItem.ToString.Split(":")(1)
+                Untergrenze = 1
+                Obergrenze = 100
                 Chart1.Series(0).Points.Clear()
                 Chart1.Series(1).Points.Clear()
                 Chart1.Series(2).Points.Clear()
@@ -1132,7 +1136,6 @@ Public Class Switch
                 ' Ballast_Key is "B05", which skips the dash.
                 Gerät_Key = ComboBox2.SelectedItem.Key.ToString.Substring(0, 12)
                 Ballast_Key = ComboBox2.SelectedItem.Key.ToString.Substring(13)
-                Dim Art As String = ComboBox2.SelectedItem.Key.ToString.Substring(14)
 
                 ' The default bounds 1 and 100 stand unless the target is a single ballast with an
                 ' entry in the device's ballast scenes. Any failure in this lookup keeps the
@@ -1146,8 +1149,8 @@ Public Class Switch
                                 If Not IsNothing(Ballast) Then
                                     ' Entries 18 and 19 of the ballast's dim levels are raw values
                                     ' and go through NtoX; raw 1 and 254 give 0 and 100.
-                                    X_Minimum = NtoX(Ballast.Dimlevel(18))
-                                    X_Maximum = NtoX(Ballast.Dimlevel(19))
+                                    Untergrenze = NtoX(Ballast.Dimlevel(18))
+                                    Obergrenze = NtoX(Ballast.Dimlevel(19))
                                 End If
                             End If
                         Next
@@ -1159,29 +1162,29 @@ Public Class Switch
 
                 ' Each bound is drawn as three points at 0, 20 and 100 % brightness. Series 0 and
                 ' 1 are MinLine and MaxLine, and series 2 is the curve.
-                Chart1.Series(0).Points.AddXY(0, X_Minimum)
-                Chart1.Series(0).Points.AddXY(20, X_Minimum)
-                Chart1.Series(0).Points.AddXY(100, X_Minimum)
-                Chart1.Series(1).Points.AddXY(0, X_Maximum)
-                Chart1.Series(1).Points.AddXY(20, X_Maximum)
-                Chart1.Series(1).Points.AddXY(100, X_Maximum)
+                Chart1.Series(0).Points.AddXY(0, Untergrenze)
+                Chart1.Series(0).Points.AddXY(20, Untergrenze)
+                Chart1.Series(0).Points.AddXY(100, Untergrenze)
+                Chart1.Series(1).Points.AddXY(0, Obergrenze)
+                Chart1.Series(1).Points.AddXY(20, Obergrenze)
+                Chart1.Series(1).Points.AddXY(100, Obergrenze)
 
                 For i = 0 To 100
                     ' The curve is offset plus slope times brightness. With offset 10 and slope
                     ' 0.5, 40 % brightness gives a 30 % dim level, before clamping to the bounds.
-                    Dim Y_Level = Y_min + i * Y_max
+                    Dim Y_Level = Offset + i * Anstieg
 
-                    If Y_Level > X_Maximum Then
-                        Y_Level = X_Maximum
+                    If Y_Level > Obergrenze Then
+                        Y_Level = Obergrenze
                     End If
                     ' Below the lower bound, the "(min. 1)" triggers always lift the value to the
                     ' bound. Otherwise a positive value is lifted, a negative one drops to 0 and
                     ' exactly 0 stays 0, so only the plain variant can reach 0.
-                    If Y_Level < X_Minimum Then
+                    If Y_Level < Untergrenze Then
                         If ComboBox3.SelectedItem = "Helligkeitsänderung (min. 1)" Or ComboBox3.SelectedItem = "Brightness change (min. 1)" Then
-                            Y_Level = X_Minimum
+                            Y_Level = Untergrenze
                         ElseIf Y_Level > 0 Then
-                            Y_Level = X_Minimum
+                            Y_Level = Untergrenze
                         ElseIf Y_Level < 0 Then
                             Y_Level = 0
 
@@ -1223,7 +1226,7 @@ Public Class Switch
     End Sub
 
 
-    Private Sub TestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TestToolStripMenuItem.Click
+    Private Sub TestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AlleSchließenToolStripMenuItem.Click
         ' Closes the docked windows for both "RPS" and "P1" by way of MainForm.
         MainForm.CloseMultipleDockContent("RPS")
         MainForm.CloseMultipleDockContent("P1")
