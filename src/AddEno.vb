@@ -66,7 +66,7 @@ Public Class AddEno
             Try
                 ' The result is not kept. The conversion only serves as a check, and any exception
                 ' it throws rejects the address.
-                Dim eno_value As UInteger = Convert.ToUInt32(eno, 16)
+                Convert.ToUInt32(eno, 16)
 
                 ' Setting DialogResult closes the modal dialog; on the rejection paths it stays
                 ' unset, so the dialog stays open for correction.

@@ -65,11 +65,8 @@ Public Class Info
             Button2.BackgroundImage = My.Resources.SYROVIOCorpLogo_RGB_pos_2016_01_oSZ
 
         End If
-        Dim assemblyName1 As System.Reflection.AssemblyName = System.Reflection.Assembly.GetEntryAssembly().GetName()
-
-        Dim majorVersion As Integer = assemblyName1.Version.Major
-        Dim minorVersion As Integer = assemblyName1.Version.Minor
-        Label1.Text = "Version " & majorVersion & "." & minorVersion
+        Dim assemblyVersion As Version = System.Reflection.Assembly.GetEntryAssembly().GetName().Version
+        Label1.Text = "Version " & assemblyVersion.Major & "." & assemblyVersion.Minor
         ' Deployment.CurrentVersion throws when the application was not installed through
         ' ClickOnce. In that case the label is left blank.
         Try

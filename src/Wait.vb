@@ -1,18 +1,18 @@
 Public Class Wait
-    Dim zeit1 As Date
-    Dim wert1
+    Dim Schließzeit As Date
+    Dim LetzterWert
 
     ''' <summary>
     ''' Each change in progress pushes the close deadline 10 seconds ahead.
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        If ProgressBar1.Value <> wert1 Then
-            zeit1 = Date.Now.AddSeconds(10)
-            wert1 = ProgressBar1.Value
+        If ProgressBar1.Value <> LetzterWert Then
+            Schließzeit = Date.Now.AddSeconds(10)
+            LetzterWert = ProgressBar1.Value
         End If
         ' When progress has stalled, the user may close the window; it closes itself only if
         ' progress is above zero.
-        If zeit1 < Date.Now Then
+        If Schließzeit < Date.Now Then
             ControlBox = True
             If ProgressBar1.Value > 0 Then
                 Dispose()
@@ -22,7 +22,7 @@ Public Class Wait
 
 
     Private Sub Wait_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        wert1 = ProgressBar1.Value
-        zeit1 = Date.Now.AddSeconds(10)
+        LetzterWert = ProgressBar1.Value
+        Schließzeit = Date.Now.AddSeconds(10)
     End Sub
 End Class
