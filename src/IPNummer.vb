@@ -10,8 +10,8 @@ Public Class IPnummer
             ' All four octets are converted before any is kept, so bad input throws and leaves
             ' the old address whole. Parts after the fourth are ignored.
             Try
-                Dim bytes() As String = value.Split(".")
-                Dim octets() As Byte = {bytes(0), bytes(1), bytes(2), bytes(3)}
+                Dim parts() As String = value.Split(".")
+                Dim octets() As Byte = {parts(0), parts(1), parts(2), parts(3)}
 
                 IP0_ = octets(0)
                 IP1_ = octets(1)
@@ -31,15 +31,15 @@ Public Class IPnummer
 
     Public ReadOnly Property UShorts As UInt16()
         Get
-            Dim cbs(3) As Byte
+            Dim octets(3) As Byte
 
 
-            cbs(0) = IP0_
-            cbs(1) = IP1_
-            cbs(2) = IP2_
-            cbs(3) = IP3_
-            Dim wert0 As UInt16 = BitConverter.ToUInt16(cbs, 0)
-            Dim wert1 As UInt16 = BitConverter.ToUInt16(cbs, 2)
+            octets(0) = IP0_
+            octets(1) = IP1_
+            octets(2) = IP2_
+            octets(3) = IP3_
+            Dim wert0 As UInt16 = BitConverter.ToUInt16(octets, 0)
+            Dim wert1 As UInt16 = BitConverter.ToUInt16(octets, 2)
             Return {wert0, wert1}
 
         End Get

@@ -10,8 +10,8 @@ Public Class NodeSorter
         Dim TreeNodeX As TreeNode = CType(x, TreeNode)
         Dim TreeNodeY As TreeNode = CType(y, TreeNode)
 
-        Dim StringX() As String = TreeNodeX.Name.Split(CType("-", Char))
-        Dim StringY() As String = TreeNodeY.Name.Split(CType("-", Char))
+        Dim StringX() As String = TreeNodeX.Name.Split("-"c)
+        Dim StringY() As String = TreeNodeY.Name.Split("-"c)
         If StringX.Count = 2 And StringY.Count = 2 Then
             If StringX(1).Contains("D") And StringY(1).Contains("D") Then
                 Return [String].Compare(TreeNodeX.Text, TreeNodeY.Text)
