@@ -1226,7 +1226,7 @@ Public Class Switch
     End Sub
 
 
-    Private Sub TestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AlleSchließenToolStripMenuItem.Click
+    Private Sub AlleSchließenToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AlleSchließenToolStripMenuItem.Click
         ' Closes the docked windows for both "RPS" and "P1" by way of MainForm.
         MainForm.CloseMultipleDockContent("RPS")
         MainForm.CloseMultipleDockContent("P1")
